@@ -1,0 +1,7 @@
+Namespace lorvaraANZSTypes.beam
+''' <summary>
+''' Declares no members; it supplies only this type name here.
+''' </summary>
+Public Class types
+End Class
+End Namespace
