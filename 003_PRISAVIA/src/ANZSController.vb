@@ -3,7 +3,7 @@ Imports MB.Wnd
 
 Imports Helper_Graphics.Charts
 
-Imports PRISAVIA.sciANZSTypes
+Imports PRISAVIA.lorvaraANZSTypes
 Imports PRISAVIA.mibeFen
 Imports Aslab_member_check_base
 
@@ -83,12 +83,12 @@ Module ANZSController
         Dim _loading_and_material_options As mibeFen.ANZS_loading_and_material_options
         _loading_and_material_options = New mibeFen.ANZS_loading_and_material_options
         'Specify the associated input parameters.
-        Dim concrete_type As sciANZSTypes.slab.types.ANZS_concrete_type
+        Dim concrete_type As lorvaraANZSTypes.slab.types.ANZS_concrete_type
         ' Only type 0 is mapped. Any other slab.type leaves concrete_type at its default enum
         ' value of zero.
         Select Case slab.type
             Case 0
-                concrete_type = sciANZSTypes.slab.types.ANZS_concrete_type.NWC
+                concrete_type = lorvaraANZSTypes.slab.types.ANZS_concrete_type.NWC
             Case Else
                 '
                 'to add new concrete types, such as HWC, insert cases here,
@@ -374,25 +374,25 @@ Module ANZSController
             Call calcResistances()
 
             ' Is the web crushing strength adequate?
-            Call chkWebCrush(FAIL, strix)
+            Call ANZSDesignChecks.chkWebCrush(FAIL, strix)
 
             ' Is the sagging / hogging bending strength adequate?
-            Call chkBM(FAIL, m1, x, m1ok, m1SLSNegLimit, m1ULSLimit, m1ULSNeg, m1ULSPos, mres, mrp, _
+            Call ANZSDesignChecks.chkBM(FAIL, m1, x, m1ok, m1SLSNegLimit, m1ULSLimit, m1ULSNeg, m1ULSPos, mres, mrp, _
                         strix, pim_res6, pim_res7, noPropSpanCases)
 
             ' Is the vertical shear strength adequate?
-            Call chkV(FAIL, VR, m1ok, Vpunch_r, Vpunch_1, Vpunch_2, VRd_punch, mrp, strix)
+            Call ANZSDesignChecks.chkV(FAIL, VR, m1ok, Vpunch_r, Vpunch_1, Vpunch_2, VRd_punch, mrp, strix)
 
             ' Is the pattern load being applied compatible with the earlier assumptions?
             If curProject.iLocale = en_locale.L07_Australia Then Call Au_ploadcheck(FAIL, strix)
 
             ' Is the vertical and bending shear interaction satisfactory?
-            Call chkBMV(FAIL, strix)
+            Call ANZSDesignChecks.chkBMV(FAIL, strix)
 
             ' Is the check for web crushing and bending moment OK?
-            Call chkWCandBM(FAIL, strix)
+            Call ANZSDesignChecks.chkWCandBM(FAIL, strix)
 
-            Call chkCSDeflection(noPropSpanCases, FAIL, strix)
+            Call ANZSDesignChecks.chkCSDeflection(noPropSpanCases, FAIL, strix)
 
         End If
 
@@ -445,7 +445,7 @@ Module ANZSController
 
                 If lError_Code <> 0 Then Exit Sub
                 ' -1 in place of the span-case count marks the composite-stage bending check.
-                Call chkBM(FAIL, m1, x, m1ok, m1SLSNegLimit, m1ULSLimit, m1ULSNeg, m1ULSPos, mres, mrp, strix, rslt_pim.slab_res1_uls_lc1, rslt_pim.slab_res2_uls_lc2, -1)
+                Call ANZSDesignChecks.chkBM(FAIL, m1, x, m1ok, m1SLSNegLimit, m1ULSLimit, m1ULSNeg, m1ULSPos, mres, mrp, strix, rslt_pim.slab_res1_uls_lc1, rslt_pim.slab_res2_uls_lc2, -1)
 
                 Dim AddBarReinf As Single = 0
                 ' This zeroes and then rewrites columns 14 and 15 of lLoad.all and lLoad.ALR on
@@ -453,9 +453,9 @@ Module ANZSController
                 Call MinimumTransverseBar(AddBarReinf)
                 Bar.Area_transv_reinf_concentr_load = AddBarReinf
 
-                Call chkShearBond(FAIL, mrp, strix)
-                Call chkV(FAIL, VR, m1ok, Vpunch_r, Vpunch_1, Vpunch_2, VRd_punch, mrp, strix)
-                Call chkPunchShear(m1ok, ManNS, AsCritical, mrp, faifun, actual_spacing, RLd, AzMesh, NS_span, strix)
+                Call ANZSDesignChecks.chkShearBond(FAIL, mrp, strix)
+                Call ANZSDesignChecks.chkV(FAIL, VR, m1ok, Vpunch_r, Vpunch_1, Vpunch_2, VRd_punch, mrp, strix)
+                Call ANZSDesignChecks.chkPunchShear(m1ok, ManNS, AsCritical, mrp, faifun, actual_spacing, RLd, AzMesh, NS_span, strix)
 
                 Dim S2leff As Single
                 S2leff = Slab.Leff
@@ -464,9 +464,9 @@ Module ANZSController
                 ' NS.defD.
                 Call calcPIMdeflection(S2leff)
 
-                Call chkNSDeflection(FAIL, strix)
+                Call ANZSDesignChecks.chkNSDeflection(FAIL, strix)
 
-                Call chkDynamics(FAIL, fdyn, strix)
+                Call ANZSDesignChecks.chkDynamics(FAIL, fdyn, strix)
 
                 ' A fibre-reinforced slab flagged for fibre fire data with none supplied stops
                 ' here with error code vbObjectError + 2001. It calls Reset before returning.
@@ -483,7 +483,7 @@ Module ANZSController
 
                 ' clearSpanCS is filled only by the construction block, so on a "NORM" call it is
                 ' still zero.
-                Call chkEuroFire(FAIL, FIL1, FIL2, dTemp, clearSpanCS, rslt_pim.slab_res6_fire)
+                Call ANZSDesignChecks.chkEuroFire(FAIL, FIL1, FIL2, dTemp, clearSpanCS, rslt_pim.slab_res6_fire)
 
                 If (lError_Code <> 0) Then
                     Exit Sub
@@ -513,7 +513,7 @@ Module ANZSController
         Dim UF As ArrayList = Nothing
         Dim total_udl As Single
         Dim Av As Double
-        Dim datahelper As sciANZSSupportCalcs.sci_cls_utils = New sciANZSSupportCalcs.sci_cls_utils
+        Dim datahelper As lorvaraANZSSupportCalcs.lorvara_cls_utils = New lorvaraANZSSupportCalcs.lorvara_cls_utils
 
         '
         'SLS deflection max of imposed / occupancy loads and partitions
@@ -919,7 +919,7 @@ Module ANZSController
         interaction = Deck.LongShearMeth
 
         'Do the calcs for both shear and moment
-        slab_res = ts_ec_pim(CType(interaction, sciANZSTypes.slab.types.en_longShearMeth))
+        slab_res = ts_ec_pim(CType(interaction, lorvaraANZSTypes.slab.types.en_longShearMeth))
 
         'return some values for general use
         maxUF = slab_res.UF_max
@@ -939,11 +939,11 @@ Module ANZSController
                                   ByRef UF As Double)
 
         Dim slab_check As New ANZS_slab_section_check
-        Dim slab_web_type As sciANZSTypes.slab.types.en_EC_metal_sheet_stiffening_at_support
+        Dim slab_web_type As lorvaraANZSTypes.slab.types.en_EC_metal_sheet_stiffening_at_support
 
-        slab_web_type = sciANZSTypes.slab.types.en_EC_metal_sheet_stiffening_at_support.web_without_stiffening
+        slab_web_type = lorvaraANZSTypes.slab.types.en_EC_metal_sheet_stiffening_at_support.web_without_stiffening
 
-        slab_web_type = sciANZSTypes.slab.types.en_EC_metal_sheet_stiffening_at_support.web_without_stiffening
+        slab_web_type = lorvaraANZSTypes.slab.types.en_EC_metal_sheet_stiffening_at_support.web_without_stiffening
 
         Dim wcmid_i As Double
 
@@ -1329,9 +1329,9 @@ Module ANZSController
         Qk1d = Qk1d * 1000
         FvRd = FvRd * 1000
 
-        Dim IEM As New sciANZSSupportCalcs.sci_IEM_method
-        Dim SBEM As New sciANZSSupportCalcs.sci_cls_SimpleBeamEquations
-        Dim dh As New sciANZSSupportCalcs.sci_cls_utils
+        Dim IEM As New lorvaraANZSSupportCalcs.lorvara_IEM_method
+        Dim SBEM As New lorvaraANZSSupportCalcs.lorvara_cls_SimpleBeamEquations
+        Dim dh As New lorvaraANZSSupportCalcs.lorvara_cls_utils
 
         Dim span1loadULS, span2loadULS, span3loadULS, patchloadULS, span1loadSLS, span2loadSLS, span3loadSLS, patchloadSLS, patchloadstart, patchloadend As Double
         span1loadULS = 0
@@ -1871,8 +1871,8 @@ Module ANZSController
         Dim defx As Double()
         Dim defreactL As Double()
         Dim defreactR As Double()
-        Dim IEM As New sciANZSSupportCalcs.sci_IEM_method
-        Dim dh As New sciANZSSupportCalcs.sci_cls_utils
+        Dim IEM As New lorvaraANZSSupportCalcs.lorvara_IEM_method
+        Dim dh As New lorvaraANZSSupportCalcs.lorvara_cls_utils
 
         IEM.EIhog_k = EIhog_k
         IEM.EIhog_m = EIhog_m
@@ -1963,8 +1963,8 @@ Module ANZSController
         Dim defx As Double()
         Dim defreactL As Double()
         Dim defreactR As Double()
-        Dim IEM As New sciEurocodeSupportCalcs.sci_IEM_method
-        Dim dh As New sciEurocodeSupportCalcs.sci_cls_utils
+        Dim IEM As New lorvaraEurocodeSupportCalcs.lorvara_IEM_method
+        Dim dh As New lorvaraEurocodeSupportCalcs.lorvara_cls_utils
 
 
         IEM.EIhog_k = EIhog_k
@@ -2012,7 +2012,7 @@ Module ANZSController
     ''' </summary>
     Public Sub IEM_evaluate_envelope_forces(ByVal Map1 As Double, ByVal Man1 As Double, ByVal ManW1 As Double, ByVal Va1 As Double, ByVal VaM1 As Double, ByVal VaW1 As Double, ByVal Ra1 As Double, ByVal xmP1 As Double, ByVal RaW1 As Double, ByVal VaMW1 As Double, ByVal ManSLS1 As Double, ByVal VaSLS1 As Double, ByVal Map2 As Double, ByVal Man2 As Double, ByVal ManW2 As Double, ByVal Va2 As Double, ByVal VaM2 As Double, ByVal VaW2 As Double, ByVal Ra2 As Double, ByVal xmP2 As Double, ByVal RaW2 As Double, ByVal VaMW2 As Double, ByVal ManSLS2 As Double, ByVal VaSLS2 As Double, ByVal Map3 As Double, ByVal Man3 As Double, ByVal ManW3 As Double, ByVal Va3 As Double, ByVal VaM3 As Double, ByVal VaW3 As Double, ByVal Ra3 As Double, ByVal xmP3 As Double, ByVal RaW3 As Double, ByVal VaMW3 As Double, ByVal ManSLS3 As Double, ByVal VaSLS3 As Double, ByVal Map4 As Double, ByVal Man4 As Double, ByVal ManW4 As Double, ByVal Va4 As Double, ByVal VaM4 As Double, ByVal VaW4 As Double, ByVal Ra4 As Double, ByVal xmP4 As Double, ByVal RaW4 As Double, ByVal VaMW4 As Double, ByVal ManSLS4 As Double, ByVal VaSLS4 As Double, ByVal Map5 As Double, ByVal Man5 As Double, ByVal ManW5 As Double, ByVal Va5 As Double, ByVal VaM5 As Double, ByVal VaW5 As Double, ByVal Ra5 As Double, ByVal xmP5 As Double, ByVal RaW5 As Double, ByVal VaMW5 As Double, ByVal ManSLS5 As Double, ByVal VaSLS5 As Double, ByVal Map6 As Double, ByVal Man6 As Double, ByVal ManW6 As Double, ByVal Va6 As Double, ByVal VaM6 As Double, ByVal VaW6 As Double, ByVal Ra6 As Double, ByVal xmP6 As Double, ByVal RaW6 As Double, ByVal VaMW6 As Double, ByVal ManSLS6 As Double, ByVal VaSLS6 As Double, ByRef Map As Double, ByRef RLP As Double, ByRef xmP As Double, ByRef ManW As Double, ByRef Mapn As Double, ByRef RLM As Double, ByRef VaW As Double, ByRef VaMW As Double, ByRef VaWMaxReac As Double, ByRef ManWMaxReac As Double, ByRef VaMWMaxReac As Double, ByRef VaMMaxOverallShear As Double, ByRef VAMWMaxIntermShear As Double, ByRef ManWMaxIntermShear As Double, ByRef ManSLS As Double, ByRef VaSLSMaxHog As Double, ByRef VaSLS As Double, ByRef ManSLSMaxReac As Double, ByRef Rmax As Double)
 
-        Dim dh As New sciANZSSupportCalcs.sci_cls_utils
+        Dim dh As New lorvaraANZSSupportCalcs.lorvara_cls_utils
         Dim envelope_result_location As Integer
 
         ' Sagging moments are negative, so the governing sagging moment is the minimum of the six.

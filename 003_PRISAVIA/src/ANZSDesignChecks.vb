@@ -162,7 +162,7 @@ Module ANZSDesignChecks
             Dim chk_obj As New PRISAVIA.lorvaraANZSSupportCalcs.lorvara_cls_utils
 
 
-            Call runPIMethod(en_load_combination.EC_lc1, slab_res1, RW_EC1, ys_arr, uls_Dbl_arr, uds_Dbl_arr, udlT, roofPitch)
+            Call ANZSController.runPIMethod(en_load_combination.EC_lc1, slab_res1, RW_EC1, ys_arr, uls_Dbl_arr, uds_Dbl_arr, udlT, roofPitch)
 
             z_all = RW_EC1
 
@@ -186,7 +186,7 @@ Module ANZSDesignChecks
             MrP_filt_Dbl = slab_res1.M_plRd(slab_res1.UF_max_indx)
             '=====================================================================================================
             'dual spans
-            Call runPIMethod(en_load_combination.EC_lc2, slab_res2, RW_EC1, ys_arr, uls_Dbl_arr, uds_Dbl_arr, udlT, roofPitch)
+            Call ANZSController.runPIMethod(en_load_combination.EC_lc2, slab_res2, RW_EC1, ys_arr, uls_Dbl_arr, uds_Dbl_arr, udlT, roofPitch)
 
             Dim z_all_2 = RW_EC1
             NS.udlT_ec2 = udlT
@@ -372,7 +372,7 @@ Module ANZSDesignChecks
             Dim Va_Dbl As Double = Double.NaN
             ' Deck.Vr set below is read by Au_ploadcheck as the reaction resistance, so this
             ' construction-stage shear check must run before the point load check.
-            Call ShearResistance_EC(i1, Va, Va_Dbl, UF)
+            Call ANZSController.ShearResistance_EC(i1, Va, Va_Dbl, UF)
             CS.Vr = Va_Dbl / 1000
             Deck.Vr = CS.Vr
             ufs.bb = UF                 'Stored for ultimate limit checks
@@ -1114,7 +1114,7 @@ Module ANZSDesignChecks
         Dim Mp1 As Double
         Dim ys_arr As New ArrayList
         Dim Mnet_obj As New PRISAVIA.lorvaraANZSSupportCalcs.lorvara_cls_utils
-        Call runPIMethod(en_load_combination.ECB_Fire, slab_res3, Mp1, ys_arr, ys_arr, ys_arr, Mp1, Mp1)
+        Call ANZSController.runPIMethod(en_load_combination.ECB_Fire, slab_res3, Mp1, ys_arr, ys_arr, ys_arr, Mp1, Mp1)
         ' Fire design moment is the largest value from the plastic method results.
         Fire.Ma = Mnet_obj.get_maximum_of_arrayList(slab_res3.M_des)
 

@@ -1,6 +1,16 @@
 Imports System.Math
 
 Module BSFire
+    ' Working state of the fibre fire analysis (ABF and the routines it calls).
+    Private sign As Single
+    Private xl, P_cen, FindPhi, FindPhi_inc, FindPhi_prev, Phi_max, Phi_Max_mom, Phi_Min_mom As Single
+    Private ReactionA, ReactionB, ReactA_Tot, ReactB_Tot, SumPtLa, SumPtLb, SumADLa, SumADLb As Single
+    Private PtL_mom, ADL_mom, Max_App_Mom, FForce_Max, Def_prev, Defl_max, Defl_limit As Single
+    Private bond_len, BLen_Max, max_strain As Single
+    Private ADL(), ADLWid(), ADL_start(), ADL_end(), PtL(), PtWid(), locPtL() As Single
+    Private nseg, found As Integer
+    Private High_Rot, NoSolution, MaxRot, Limits, LastStep, First_Pass, Single_Span, lastR As Boolean
+    Private msg As String
     ''' <summary>
     ''' Sagging and hogging fire moment capacities per metre width, for one fire period fr (60, 90
     ''' or 120) and concrete type. Any other fr gives zero hogging moment. The bar then keeps full

@@ -1,6 +1,6 @@
 Imports PRISAVIA.modGLB
-Imports PRISAVIA.sciEurocodeTypes.slab.types
-Imports PRISAVIA.sciEurocodeSupportCalcs
+Imports PRISAVIA.lorvaraEurocodeTypes.slab.types
+Imports PRISAVIA.lorvaraEurocodeSupportCalcs
 Imports PRISAVIA.dorsaRix
 Imports PRISAVIA.Aslab_member_check_base
 
@@ -39,7 +39,7 @@ Module EC3_EC4Controller
         Dim fck_ As Double = Slab.fck
         Dim epsilon_c As Double = Double.NaN
         Dim Ecm As Double = Double.NaN
-        Dim et_concrete_type As PRISAVIA.sciEurocodeTypes.slab.types.en_EC_concrete_type
+        Dim et_concrete_type As PRISAVIA.lorvaraEurocodeTypes.slab.types.en_EC_concrete_type
         Select Case Slab.type
             Case en_slabType.stNormal
                 et_concrete_type = en_EC_concrete_type.NWC
@@ -202,12 +202,12 @@ Module EC3_EC4Controller
             '---
             If lError_Code Then Exit Sub
             Call calcResistances()
-            Call chkWebCrush(FAIL, strix)
-            Call chkBM(FAIL, fai, susb, mes, mel1, mem, vplrdwc, vrdwc, mv, melv, strix, rslt_m, rslt_v, Prop)
-            Call chkV(FAIL, mev, mes, vrd, mesv, vplrd, mnebar, melv, strix)
-            Call chkBMV(FAIL, strix)
-            Call chkWCandBM(FAIL, strix)
-            Call chkCSDeflection(Prop, FAIL, strix)
+            Call ECDesignChecks.chkWebCrush(FAIL, strix)
+            Call ECDesignChecks.chkBM(FAIL, fai, susb, mes, mel1, mem, vplrdwc, vrdwc, mv, melv, strix, rslt_m, rslt_v, Prop)
+            Call ECDesignChecks.chkV(FAIL, mev, mes, vrd, mesv, vplrd, mnebar, melv, strix)
+            Call ECDesignChecks.chkBMV(FAIL, strix)
+            Call ECDesignChecks.chkWCandBM(FAIL, strix)
+            Call ECDesignChecks.chkCSDeflection(Prop, FAIL, strix)
         End If
         '
         If bSpanTypeChange Then SpanType = spanTypeSave
@@ -238,18 +238,18 @@ Module EC3_EC4Controller
                 Call MinimumMesh(FAIL, "")
                 If lError_Code Then Exit Sub
                 ' EC
-                Call chkBM(FAIL, fai, susb, mes, mel1, mem, vplrdwc, vrdwc, mv, melv, strix, rslt_pim.slab_res1_uls_lc1, rslt_pim.slab_res2_uls_lc2, -1)
+                Call ECDesignChecks.chkBM(FAIL, fai, susb, mes, mel1, mem, vplrdwc, vrdwc, mv, melv, strix, rslt_pim.slab_res1_uls_lc1, rslt_pim.slab_res2_uls_lc2, -1)
                 Dim additionalTransverseBarReinf As Single = 0.0!
                 ' Rewrites columns 14 and 15 of lLoad.all and lLoad.ALR on every call. The checks
                 ' after it see the new values.
                 Call MinimumTransverseBar(additionalTransverseBarReinf)
                 Bar.Area_transv_reinf_concentr_load = additionalTransverseBarReinf
-                Call chkShearBond(FAIL, melv, strix)
-                Call chkV(FAIL, mev, mes, vrd, mesv, vplrd, mnebar, melv, strix)
-                Call chkPunchShear(mes, vax, menebar, melv, strx, mes1, mne1, mev1, mesv1, strix)
+                Call ECDesignChecks.chkShearBond(FAIL, melv, strix)
+                Call ECDesignChecks.chkV(FAIL, mev, mes, vrd, mesv, vplrd, mnebar, melv, strix)
+                Call ECDesignChecks.chkPunchShear(mes, vax, menebar, melv, strx, mes1, mne1, mev1, mesv1, strix)
                 Call calcPIMdeflection(Slab.Leff)
-                Call chkNSDeflection(FAIL, strix)
-                Call chkDynamics(FAIL, fdyn, strix)
+                Call ECDesignChecks.chkNSDeflection(FAIL, strix)
+                Call ECDesignChecks.chkDynamics(FAIL, fdyn, strix)
                 '
                 If Slab.reinfType = reinforcement_type.rtFibre Then
                     ' A fibre slab with Fibre.Flag set needs fire data. With FireDataCount 0 the
@@ -259,7 +259,7 @@ Module EC3_EC4Controller
 
                 ' LeffCS is assigned only in the construction-stage block. For anCode NORM it is
                 ' passed as 0.
-                Call chkEuroFire(FAIL, FIL1, FIL2, thrd, LeffCS, _
+                Call ECDesignChecks.chkEuroFire(FAIL, FIL1, FIL2, thrd, LeffCS, _
                                  rslt_pim.slab_res6_fire)
                 '
                 If lError_Code Then Exit Sub
@@ -282,7 +282,7 @@ Module EC3_EC4Controller
             ufs As ArrayList = Nothing
         '
         Dim udl As Single, Av As Double
-        Dim ec As New sci_cls_utils
+        Dim ec As New lorvara_cls_utils
         '
         runPIMethod(en_load_combination.sls_deflection_imposed_occupancy_partitions, _
                     rslt_pim.slab_res3_sls_deflection_imposed_occupancy_partitions, _
@@ -878,9 +878,9 @@ Module EC3_EC4Controller
         Mr = Mr * 1000 : EIsag = EIsag / (10 ^ 6) : EIhog_noshear = EIhog_noshear / (10 ^ 6)
         Gk1a_sup = Gk1a_sup * 1000 : Qk1a = Qk1a * 1000 : Qk1b = Qk1b * 1000 : Qk1c = Qk1c * 1000 : FvRd = FvRd * 1000 'in N units, Nm2, Nmm2
         '1.  beam with equations
-        Dim IEM_ As New sci_IEM_method()
-        Dim bb As New sci_cls_SimpleBeamEquations()
-        Dim ec As New sci_cls_utils
+        Dim IEM_ As New lorvara_IEM_method()
+        Dim bb As New lorvara_cls_SimpleBeamEquations()
+        Dim ec As New lorvara_cls_utils
         Dim s1ULS As Double = 0.0#, s2ULS As Double = 0.0#, s3ULS As Double = 0.0#, pULS As Double = 0.0#, _
             s1SLS As Double = 0.0#, s2SLS As Double = 0.0#, s3SLS As Double = 0.0#, pSLS As Double = 0.0#, _
             pStart As Double = 0.0#, pEnd As Double = 0.0#
@@ -1303,7 +1303,7 @@ Module EC3_EC4Controller
         ' EIhog value is the same for hog1 and hog2m
         '
         Dim defl_sls As Double() = Nothing, vset_sls As Double() = Nothing, mset_sls As Double() = Nothing
-        Dim IEM_ As New sci_IEM_method(), ec As New sci_cls_utils
+        Dim IEM_ As New lorvara_IEM_method(), ec As New lorvara_cls_utils
         IEM_.EIhog_k = EIhog_k : IEM_.EIhog_m = EIhog_m : IEM_.EIhog_noshear = EIhog_noshear : IEM_.EIsag = EIsag : IEM_.FvRd = FvRd
         Call IEM_.main(0, SPAN1, SPAN2, 0, _
                        span1loadULS, _
@@ -1365,7 +1365,7 @@ Module EC3_EC4Controller
         ' EIhog value is the same for hog1 and hog2
         '
         Dim defl_sls As Double() = Nothing, vset_sls As Double() = Nothing, mset_sls As Double() = Nothing
-        Dim IEM_ As New sci_IEM_method(), ec As New sci_cls_utils
+        Dim IEM_ As New lorvara_IEM_method(), ec As New lorvara_cls_utils
         IEM_.EIhog_k = EIhog_k : IEM_.EIhog_m = EIhog_m : IEM_.EIhog_noshear = EIhog_noshear : IEM_.EIsag = EIsag : IEM_.FvRd = FvRd
         Call IEM_.main(SPAN1, SPAN2, SPAN3, _
                        span1loadULS, span2loadULS, span3loadULS, patchloadULS, _
@@ -1411,7 +1411,7 @@ Module EC3_EC4Controller
                                             ByRef VaWMaxReac As Double, ByRef ManWMaxReac As Double, ByRef VaMWMaxReac As Double, _
                                             ByRef VaMMaxOverallShear As Double, ByRef VAMWMaxIntermShear As Double, ByRef ManWMaxIntermShear As Double, _
                                             ByRef ManSLS As Double, ByRef VaSLSMaxHog As Double, ByRef VaSLS As Double, ByRef ManSLSMaxReac As Double, ByRef Rmax As Double)
-        Dim ec As New sci_cls_utils
+        Dim ec As New lorvara_cls_utils
         Dim ipos As Integer
         ' Map is the most negative moment over the five patterns. ipos is overwritten by every
         ' MIN5/MAX5 call, and each If chain below reads the ipos of the call just before it.

@@ -2,9 +2,9 @@
 
 Imports PRISAVIA.dorsaRix
 Imports PRISAVIA.dorsaRix.ECFire
-Imports PRISAVIA.sciEurocodeTypes.slab
-Imports PRISAVIA.sciEurocodeSupportCalcs
-Imports PRISAVIA.sciEurocodeTypes.slab.types
+Imports PRISAVIA.lorvaraEurocodeTypes.slab
+Imports PRISAVIA.lorvaraEurocodeSupportCalcs
+Imports PRISAVIA.lorvaraEurocodeTypes.slab.types
 Imports MB.Tools
 
 
@@ -188,7 +188,7 @@ Module ECDesignChecks
             Dim Ncfs As ArrayList = Nothing
             Dim udlT_ec1 As Single
             Dim Vmax1 As Double
-            Dim sci1 As sci_cls_utils = New sci_cls_utils
+            Dim sci1 As lorvara_cls_utils = New lorvara_cls_utils
 
 
             EC3_EC4Controller.runPIMethod(en_load_combination.EC_lc1, slab_res1, fi, xpl, M_pls, Ncfs, udlT_ec1, Vmax1)
@@ -969,7 +969,7 @@ Module ECDesignChecks
         Dim dum1 As Double, dum2 As Double
 
         Dim str As New ArrayList
-        Dim ECPI As sci_cls_utils = New sci_cls_utils
+        Dim ECPI As lorvara_cls_utils = New lorvara_cls_utils
 
 
         ' One ArrayList receives all three list outputs and Mef is not read. Fire.Ma is the

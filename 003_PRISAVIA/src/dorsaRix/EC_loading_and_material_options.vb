@@ -79,45 +79,45 @@ Public Class EC_loading_and_material_options
 
             Case common.types.en_EC_NADs.NAD_UK
                 Select Case concrete_type
-                    Case slab.types.en_EC_concrete_type.NWC
+                    Case lorvaraEurocodeTypes.slab.types.en_EC_concrete_type.NWC
                         Select Case concrete_grade_NWC
-                            Case slab.types.en_EC_concrete_grades_NWC.C2025
+                            Case lorvaraEurocodeTypes.slab.types.en_EC_concrete_grades_NWC.C2025
                                 fck_cyliner = 20
                                 fck_cube = 25
-                            Case slab.types.en_EC_concrete_grades_NWC.C2530
+                            Case lorvaraEurocodeTypes.slab.types.en_EC_concrete_grades_NWC.C2530
                                 fck_cyliner = 25
                                 fck_cube = 30
-                            Case slab.types.en_EC_concrete_grades_NWC.C3037
+                            Case lorvaraEurocodeTypes.slab.types.en_EC_concrete_grades_NWC.C3037
                                 fck_cyliner = 30
                                 fck_cube = 37
-                            Case slab.types.en_EC_concrete_grades_NWC.C3545
+                            Case lorvaraEurocodeTypes.slab.types.en_EC_concrete_grades_NWC.C3545
                                 fck_cyliner = 35
                                 fck_cube = 45
-                            Case slab.types.en_EC_concrete_grades_NWC.C4050
+                            Case lorvaraEurocodeTypes.slab.types.en_EC_concrete_grades_NWC.C4050
                                 fck_cyliner = 40
                                 fck_cube = 50
-                            Case slab.types.en_EC_concrete_grades_NWC.C4555
+                            Case lorvaraEurocodeTypes.slab.types.en_EC_concrete_grades_NWC.C4555
                                 fck_cyliner = 45
                                 fck_cube = 55
                         End Select
-                    Case slab.types.en_EC_concrete_type.LWC
+                    Case lorvaraEurocodeTypes.slab.types.en_EC_concrete_type.LWC
                         Select Case concrete_grade_LWC
-                            Case slab.types.en_EC_concrete_grades_LWC.C2528
+                            Case lorvaraEurocodeTypes.slab.types.en_EC_concrete_grades_LWC.C2528
                                 fck_cyliner = 25
                                 fck_cube = 28
-                            Case slab.types.en_EC_concrete_grades_LWC.C3033
+                            Case lorvaraEurocodeTypes.slab.types.en_EC_concrete_grades_LWC.C3033
                                 fck_cyliner = 30
                                 fck_cube = 33
-                            Case slab.types.en_EC_concrete_grades_LWC.C3538
+                            Case lorvaraEurocodeTypes.slab.types.en_EC_concrete_grades_LWC.C3538
                                 fck_cyliner = 35
                                 fck_cube = 38
-                            Case slab.types.en_EC_concrete_grades_LWC.C4044
+                            Case lorvaraEurocodeTypes.slab.types.en_EC_concrete_grades_LWC.C4044
                                 fck_cyliner = 40
                                 fck_cube = 44
-                            Case slab.types.en_EC_concrete_grades_LWC.C4550
+                            Case lorvaraEurocodeTypes.slab.types.en_EC_concrete_grades_LWC.C4550
                                 fck_cyliner = 45
                                 fck_cube = 50
-                            Case slab.types.en_EC_concrete_grades_LWC.C5055
+                            Case lorvaraEurocodeTypes.slab.types.en_EC_concrete_grades_LWC.C5055
                                 fck_cyliner = 50
                                 fck_cube = 55
                         End Select
@@ -149,7 +149,7 @@ Public Class EC_loading_and_material_options
                 E_cm = 37000
         End Select
 
-        If concrete_type = slab.types.en_EC_concrete_type.LWC Then
+        If concrete_type = lorvaraEurocodeTypes.slab.types.en_EC_concrete_type.LWC Then
             ' Lightweight concrete stiffness scales with the square of density over 2200, so rho
             ' must be in the same unit as that reference, and at 2200 there is no reduction. For
             ' example, a strength of 30 gives 33000, and at rho 1800 the result is 33000 ×
@@ -163,7 +163,7 @@ Public Class EC_loading_and_material_options
         Select Case NAD
             Case common.types.en_EC_NADs.NAD_UK
                 Select Case concrete_type
-                    Case slab.types.en_EC_concrete_type.NWC
+                    Case lorvaraEurocodeTypes.slab.types.en_EC_concrete_type.NWC
                         ' Only exact listed strengths map to a cube strength. Any other value
                         ' leaves fck_cube unchanged.
                         Select Case fck_cylinder
@@ -180,7 +180,7 @@ Public Class EC_loading_and_material_options
                             Case 45
                                 fck_cube = 55
                         End Select
-                    Case slab.types.en_EC_concrete_type.LWC
+                    Case lorvaraEurocodeTypes.slab.types.en_EC_concrete_type.LWC
                         ' Lightweight grades run from 25 to 50 with smaller cube increments than
                         ' normal weight, so the two tables cannot be merged.
                         Select Case fck_cylinder
@@ -220,7 +220,7 @@ Public Class EC_loading_and_material_options
                 E_cm = 37000
         End Select
 
-        If concrete_type = slab.types.en_EC_concrete_type.LWC Then
+        If concrete_type = lorvaraEurocodeTypes.slab.types.en_EC_concrete_type.LWC Then
             ' The reduction applies to whatever E_cm holds at this point, so it must stay after
             ' the modulus lookup.
             E_cm = E_cm * (rho / 2200) ^ (2)

@@ -1,7 +1,7 @@
 Imports PRISAVIA.lorvaraEurocodeTypes.slab
 
 Namespace dorsaRix
-    Public Class EC_slab_member_check
+    Partial Public Class EC_slab_member_check
         Inherits Aslab_member_check_base
         ''' <summary>
         ''' this class is used to create a PIM composite slab deck and 

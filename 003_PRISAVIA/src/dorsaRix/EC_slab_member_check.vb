@@ -1,5 +1,5 @@
 Namespace dorsaRix
-Public Class EC_slab_member_check : Inherits Aslab_member_check_base
+Partial Public Class EC_slab_member_check : Inherits Aslab_member_check_base
 
     Public Sub New()
         MyBase.New()
@@ -47,5 +47,36 @@ Public Class EC_slab_member_check : Inherits Aslab_member_check_base
         strix += "UF                    = " & UF & vbLf
 
     End Sub
+
+    Partial Public Class EC_slab_PIM
+        Public Enum en_load_type
+            full_UDL
+            line_load
+        End Enum
+
+        ''' <summary>
+        ''' One load segment; load values are per unit length of one metre strip (kN/m2 -> kN/m).
+        ''' </summary>
+        Public Structure pim_point_indx
+            Dim pt() As pim_seg_nodes
+            Dim load_value As Double
+            Dim loading_width As Double           ' only used for line loads
+            Dim perpendicular As Boolean          ' True: both effective widths are 1.0
+            Dim WidthLimitSlabEdge As Double      ' only used for line loads
+            Dim mlt As Double                     ' scaler multiplier to the load value
+            Dim load_type As en_load_type
+        End Structure
+
+        Partial Public Structure pim_seg_nodes
+            Dim coord As Double
+            Dim load_value As Double
+            Dim type As pim_pttype
+        End Structure
+
+        Private m_load_segment() As pim_point_indx
+        Private m_hf, m_hc, m_hp, m_slab_span, m_Ap, m_fypd, m_Abar, m_fybar, m_tau_uRd, m_fcd, m_ep, m_e As Double
+        Private m_Ape, m_Mpa, m_BS1, m_BS2, m_num_stud_per_meter, m_dia_stud, m_dist_toEnd_stud, m_sheet_thickness, m_youngMod, m_Imajor As Double
+        Private m_num_stud As Integer
+    End Class
 End Class
 End Namespace

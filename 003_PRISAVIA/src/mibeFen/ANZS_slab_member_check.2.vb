@@ -6,6 +6,11 @@ Partial Public Class ANZS_slab_member_check
 
     Partial Public Class EC_slab_PIM
 
+        Public Enum en_load_type
+            full_UDL
+            line_load
+        End Enum
+
         ''' <summary>
         ''' The load segment points need to have their load value converted from force per
         ''' area to force per linear length. Meaning these values should be converted with a value of 1m 
@@ -745,6 +750,8 @@ Partial Public Class ANZS_slab_member_check
             Dim coord As Double
             <System.Runtime.Serialization.DataMember()> _
             Dim load_value As Double
+            <System.Runtime.Serialization.DataMember()> _
+            Dim type As pim_pttype
             ''' <summary>
             ''' Nodes are ordered by coord alone, and load_value plays no part. An argument that is
             ''' not a pim_seg_nodes makes DirectCast throw.

@@ -2,6 +2,6 @@ Namespace lorvaraANZSTypes.beam
 ''' <summary>
 ''' Declares no members; it supplies only this type name here.
 ''' </summary>
-Public Class types
+Partial Public Class types
 End Class
 End Namespace

@@ -1,5 +1,5 @@
 Namespace lorvaraANZSTypes.common
-Public Class types
+Partial Public Class types
     Public Class lorvara_ANZS_Types
         Inherits Types_base
 

@@ -1,5 +1,5 @@
 Namespace lorvaraEurocodeTypes.common
-    Public Class types
+    Partial Public Class types
         ''' <summary>
         ''' lorvara_EC_Types declares nothing itself; all of its members come from Types_base.
         ''' </summary>
