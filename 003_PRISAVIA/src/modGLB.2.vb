@@ -59,8 +59,8 @@ Partial Public Module modGLB
         stLightWeigth = 1
     End Enum
     Public Enum en_FireEuroMeth
-        Eurocode_Standard_Method = 0
-        UK_NCCI_Method = 1
+        UK_NCCI_Method = 0
+        Eurocode_Standard_Method = 1
         Eurocode_Fibre_Method = 2
     End Enum
     Public Enum en_SlabContinuity
@@ -69,8 +69,8 @@ Partial Public Module modGLB
         scInternal = 2
     End Enum
     Public Enum reinforcement_type
-        rtMesh = 0
-        rtFibre = 1
+        rtFibre = 0
+        rtMesh = 1
     End Enum
     Public Enum eError
         mesharea_undefined = -2147219500
@@ -416,7 +416,7 @@ Partial Public Module modGLB
         Dim Cur_Fdos As Double
         Dim Cur_FR As Integer
         Dim Cur_Sthk As Integer
-        Dim Cur_td As Double
+        Dim Cur_td As Single
         Dim FibreSpan As Single
         Dim FIL1 As Single
         Dim FIL2 As Single

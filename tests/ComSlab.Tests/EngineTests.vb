@@ -26,7 +26,7 @@ Public Class EngineTests
         p.iem_flag = True
         p.slab_h = 130 : p.slab_type = 0 : p.slab_rhoW = 2400 : p.slab_rhoD = 2350 : p.slab_alpha = 10
         p.slab_fcu = 37 : p.slab_fck = 30 : p.slab_class = "C30"
-        p.slab_reinfType = 0 : p.mesh_type = "A142" : p.mesh_cover = 30 : p.mesh_layer = 1 : p.mesh_py = 500
+        p.slab_reinfType = 1 : p.mesh_type = "A142" : p.mesh_cover = 30 : p.mesh_layer = 1 : p.mesh_py = 500
         p.bar_dia = 0 : p.bar_py = 500 : p.bar_yr = 25
         p.stud_use = False : p.stud_dia = 19 : p.stud_no = 0
         p.lLoad_ilo = 3.5 : p.lLoad_ilp = 1.0 : p.lLoad_scs = 0.5 : p.lLoad_sfi = 0 : p.slab_hs = 0 : p.slab_RhoS = 0
