@@ -47,7 +47,7 @@ Partial Public Class DesignControl
     ''' Dispose does not release this field, so anything it holds outlives the control unless it is
     ''' released elsewhere.
     ''' </summary>
-    Private design As SciDesign
+    Private design As LorvaraDesign
 
     ''' <summary>
     ''' overide for a showMessageEvent

@@ -46,7 +46,7 @@ Partial Public Class LoadingControl
     ''' <summary>
     ''' No initializer here, so this stays Nothing until other code in the class assigns it.
     ''' </summary>
-    Private loading As SciLoading
+    Private loading As LorvaraLoading
 
     ''' <summary>
     ''' Raising any of these events with no subscribers does nothing, so the control works without a

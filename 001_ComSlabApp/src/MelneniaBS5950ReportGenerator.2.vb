@@ -259,7 +259,7 @@ Partial Public Class MelneniaBS5950ReportGenerator
         C1_FillTableCell(tbl, 0, 3, Format(m_rd.PRISAVIA.deck_ap, "# mm²/m"), Font_Regular, AlignHorzEnum.Near, 1, 1)
 
         C1_FillTableCell(tbl, 1, 0, "Hogging Inertia, Iyy ", Font_Regular, AlignHorzEnum.Near, 1, 1)
-        C1_FillTableCell(tbl, 1, 1, Format(m_rd.PRISAVIA.deck_Ixh / 10000, "0.000 cm4/m"), Font_Regular, AlignHorzEnum.Near, 1, 1)
+        C1_FillTableCell(tbl, 1, 1, Format(m_rd.PRISAVIA.Ixh / 10000, "0.000 cm4/m"), Font_Regular, AlignHorzEnum.Near, 1, 1)
         Doc.RenderBlock(tbl)
 
         tbl = C1_FillTable(Doc, "COMPOSITE:", Font_Caption4, 30, New String() {"30%", "20%", "30%", "20%"})

@@ -725,7 +725,7 @@ Public Class MelneniaEurocodesReportGenerator
         OutputBase.C1_FillTableCell(ctable, 0, 3, Format(m_rd.PRISAVIA.deck_ap, "# mm²/m"), OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
 
         OutputBase.C1_FillTableCell(ctable, 1, 0, "Hogging Inertia, Iy ", OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
-        OutputBase.C1_FillTableCell(ctable, 1, 1, Format(m_rd.PRISAVIA.deck_Ixh / 10000, "0.000 cm4/m"), OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
+        OutputBase.C1_FillTableCell(ctable, 1, 1, Format(m_rd.PRISAVIA.Ixh / 10000, "0.000 cm4/m"), OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
         OutputBase.C1_FillTableCell(ctable, 1, 2, "Effective area of profile ", OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
         OutputBase.C1_FillTableCell(ctable, 1, 3, Format(m_rd.PRISAVIA.deck_ape, "#0.00 mm²/m"), OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
 

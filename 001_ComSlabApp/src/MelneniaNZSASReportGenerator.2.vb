@@ -300,7 +300,7 @@ Partial Public Class MelneniaNZSASReportGenerator
 
         'Row 2: Inertia In the event of Hogging moment and Effective area: deck_ape
         Call C1_FillTableCell(tbl, 1, 0, "Hogging Inertia, Iy ", Font_Regular, 0, 1, 1)
-        Call C1_FillTableCell(tbl, 1, 1, Format(m_rd.PRISAVIA.deck_Ixh / 10000, "0.000 cm⁴/m"), Font_Regular, 0, 1, 1)
+        Call C1_FillTableCell(tbl, 1, 1, Format(m_rd.PRISAVIA.Ixh / 10000, "0.000 cm⁴/m"), Font_Regular, 0, 1, 1)
         Call C1_FillTableCell(tbl, 1, 2, "Effective area of profile ", Font_Regular, 0, 1, 1)
         Call C1_FillTableCell(tbl, 1, 3, Format(m_rd.PRISAVIA.deck_ape, "#0.00 mm²/m"), Font_Regular, 0, 1, 1)
 

@@ -163,7 +163,7 @@ Partial Public Class MelneniaNZSASReportGenerator
         'parallel loading
         If (MelneNiaResourcesManager.Client = SciMelneNiaUIClient.AsNz) Then
             'use the project manager interface for loading
-            Dim projLoading As SciLoading = ProjectManager.Project.Loading
+            Dim projLoading As LorvaraLoading = ProjectManager.Project.Loading
             ' Each parallel load is counted twice, so the loop below reads the arrays from
             ' getParallelLoad at indices 1 to twice ParallelLoads.Count. Those arrays must hold at
             ' least that many entries. For example, 2 parallel loads give rows 1 to 4.

@@ -29,7 +29,7 @@ Partial Public Class StructureControl
 
 #Region "Fields, Events and Delegates"
 
-    Private structureData As ComSlabController.SciStructure
+    Private structureData As ComSlabController.LorvaraStructure
 
     ''' <summary>
     ''' RaiseEvent on an event with no handlers does nothing and throws no error. If the host does

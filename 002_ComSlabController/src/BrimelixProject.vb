@@ -5,9 +5,9 @@ Public Class BrimelixProject
     ''' Because of WithEvents, assigning a new section through its property moves the Validate
     ''' handler to the new object.
     ''' </summary>
-    Private WithEvents m_struct As SciStructure
-    Private WithEvents m_load As SciLoading
-    Private WithEvents m_design As SciDesign
+    Private WithEvents m_struct As LorvaraStructure
+    Private WithEvents m_load As LorvaraLoading
+    Private WithEvents m_design As LorvaraDesign
     Private m_status As ProjectManager.SectionStatus
     Private m_Stages As SciStages
     Private m_MaxUF As Double
@@ -68,27 +68,27 @@ Public Class BrimelixProject
             m_Job_Props = value
         End Set
     End Property
-    Public Property ComdeckStructure As SciStructure
+    Public Property ComdeckStructure As LorvaraStructure
         Get
             Return m_struct
         End Get
-        Set(value As SciStructure)
+        Set(value As LorvaraStructure)
             m_struct = value
         End Set
     End Property
-    Public Property Loading As SciLoading
+    Public Property Loading As LorvaraLoading
         Get
             Return m_load
         End Get
-        Set(value As SciLoading)
+        Set(value As LorvaraLoading)
             m_load = value
         End Set
     End Property
-    Public Property Design As SciDesign
+    Public Property Design As LorvaraDesign
         Get
             Return m_design
         End Get
-        Set(value As SciDesign)
+        Set(value As LorvaraDesign)
             m_design = value
 
         End Set
@@ -104,9 +104,9 @@ Public Class BrimelixProject
     Public Sub New()
         Software_Props = New SoftwareVersionProperties()
         m_Job_Props = New JopProperties()
-        m_struct = New SciStructure()
-        m_load = New SciLoading()
-        m_design = New SciDesign()
+        m_struct = New LorvaraStructure()
+        m_load = New LorvaraLoading()
+        m_design = New LorvaraDesign()
         ' Status stays Unsatisfactory until MaxUF is first read.
         m_status = ProjectManager.SectionStatus.Unsatisfactory
 

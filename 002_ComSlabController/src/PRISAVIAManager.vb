@@ -794,8 +794,8 @@ Public Module PRISAVIAManager
             Catch ex As Exception
             End Try
             Try
-                PrisaviaProject.deck_WCC = ProjectManager.CurrentProfile.deck_WCC
-                LogManager.WriteToLog(" deck_WCC", PrisaviaProject.deck_WCC)
+                PrisaviaProject.WCC = ProjectManager.CurrentProfile.deck_WCC
+                LogManager.WriteToLog(" deck_WCC", PrisaviaProject.WCC)
             Catch ex As Exception
             End Try
             Try
@@ -879,8 +879,8 @@ Public Module PRISAVIAManager
 
             End Try
             Try
-                PrisaviaProject.deck_Ixh = ProjectManager.CurrentProfile.deck_Ixh
-                LogManager.WriteToLog(" deck_Ixh ", PrisaviaProject.deck_Ixh)
+                PrisaviaProject.Ixh = ProjectManager.CurrentProfile.deck_Ixh
+                LogManager.WriteToLog(" deck_Ixh ", PrisaviaProject.Ixh)
             Catch ex As Exception
 
             End Try

@@ -15,7 +15,7 @@ Partial Public Module ValidationManager
         Dim a_b As Double = 0
         Dim b_t As String = ""
 
-        Dim loading As SciLoading = ProjectManager.Project.Loading
+        Dim loading As LorvaraLoading = ProjectManager.Project.Loading
 
 #Region "UDL Validation"
 

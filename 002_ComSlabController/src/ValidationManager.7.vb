@@ -9,8 +9,8 @@ Partial Public Module ValidationManager
     Public Sub ValidateLoading(propName As String)
         Dim newCol As Double = 0
         Dim newTrib As Double = 0
-        Dim UDL As SciLoading = ProjectManager.Project.Loading
-        Dim stc As SciStructure = ProjectManager.Project.ComdeckStructure
+        Dim UDL As LorvaraLoading = ProjectManager.Project.Loading
+        Dim stc As LorvaraStructure = ProjectManager.Project.ComdeckStructure
         ' The message already held for this property is removed before the value is checked again.
         ' A corrected value then clears its earlier error or warning instead of leaving a stale
         ' one next to the new result.

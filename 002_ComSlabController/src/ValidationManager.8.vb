@@ -13,7 +13,7 @@ Partial Public Module ValidationManager
     Public Sub ValidateDesign(ByVal propName As String)
         Dim topRnf As Double = 0
         Dim btmRnf As Double = 0
-        Dim curDesign As SciDesign = ProjectManager.Project.Design
+        Dim curDesign As LorvaraDesign = ProjectManager.Project.Design
         Dim curJopProps As JopProperties = ProjectManager.Project.Job_Props
         Dim activeJopProps As JopProperties = ProjectManager.Project.Job_Props
         ' Any earlier message for this property is removed before re-checking, so each edit
@@ -413,7 +413,7 @@ Partial Public Module ValidationManager
     ''' present, then compares it with the concrete slab height.
     ''' </summary>
     Public Sub validateSlabDepth()
-        Dim curStruc As SciStructure = ProjectManager.Project.ComdeckStructure
+        Dim curStruc As LorvaraStructure = ProjectManager.Project.ComdeckStructure
         ' -1 is the sentinel for "no minimum". It stays -1 when the deck name matches none of the
         ' branches below.
         Dim minSlabDepth As Single = -1
