@@ -483,7 +483,6 @@ Partial Public Class MainForm
     Private Function PopulateReportData(ByRef repData As MelneniaReportData) As Boolean
 
         Dim flag As Boolean = False
-        repData.PRISAVIA = PRISAVIAManager.PrisaviaProject
 
         ' Any code name other than BS5950 or AS/NZS 2327 is mapped to the Eurocode setting.
         If ProjectManager.CurrentDesignCode.Name = "BS5950" Then
@@ -529,6 +528,8 @@ Partial Public Class MainForm
         ' Every report request runs the analysis again, so the results and graphs on screen are
         ' refreshed before printing.
         bResult = ComSlabController.PRISAVIAManager.Analyze
+        ' Analyze makes a new engine object, so the report reads the one it has just filled.
+        repData.PRISAVIA = PRISAVIAManager.PrisaviaProject
         If bResult = True Then
             ProjectManager.DoAnalyse = True
             FillResult()

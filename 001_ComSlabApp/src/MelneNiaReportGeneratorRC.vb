@@ -27,7 +27,7 @@ Public Class MelneniaReportData
     Public FilePath As String
     Public floorType As ReportCommonData.floor_type
     Public PrRef As String
-    Public curProject As modGLB.ProjectDetails
+    Public curProject As modGLB.currentProject
 
 #End Region
 

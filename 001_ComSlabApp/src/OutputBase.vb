@@ -257,7 +257,7 @@ Public Module OutputBase
     '*******************************************************************************
     Public Sub C1_FillTableCell(ByVal Table As C1.C1PrintDocument.RenderTable, ByVal Row As Integer, _
                                 ByVal Column As Integer, ByVal Text As String, ByVal TextFont As Font, _
-                                ByVal TextColor As Color, ByVal TextAlignHorz As C1.C1PrintDocument.AlignHorzEnum, _
+                                ByVal TextColor As Color, Optional ByVal TextAlignHorz As C1.C1PrintDocument.AlignHorzEnum = C1.C1PrintDocument.AlignHorzEnum.Left, _
                                 Optional ByVal SpanColumns As Integer = 1, Optional ByVal SpanRows As Integer = 1)
         With Table.Body.Cell(Row, Column)
             ' Spans are only set when greater than 1, so passing 1 keeps any span already on the
@@ -276,8 +276,8 @@ Public Module OutputBase
 
     '*******************************************************************************
     Public Sub C1_FillTableCell(ByVal Table As C1.C1PrintDocument.RenderTable, ByVal Row As Integer, _
-                                ByVal Column As Integer, ByVal Text As String, ByVal TextFont As Font, _
-                                ByVal TextAlignHorz As C1.C1PrintDocument.AlignHorzEnum, _
+                                ByVal Column As Integer, ByVal Text As String, Optional ByVal TextFont As Font = Nothing, _
+                                Optional ByVal TextAlignHorz As C1.C1PrintDocument.AlignHorzEnum = C1.C1PrintDocument.AlignHorzEnum.Left, _
                                 Optional ByVal SpanColumns As Integer = 1, Optional ByVal SpanRows As Integer = 1)
         C1_FillTableCell(Table, Row, Column, Text, TextFont, Color.Black, TextAlignHorz, SpanColumns, SpanRows)
     End Sub

@@ -14,6 +14,12 @@ Public Module ReportCommonData
         ftRaised = 2    'Variable for Raised floor design
     End Enum
 
+    ' The span condition, numbered as the engine's spanType.
+    Public Enum Condition As Integer
+        Simply = 1
+        Continuous = 2
+    End Enum
+
     Public Enum OutType As Integer
         All
         SummaryOutput

@@ -58,6 +58,11 @@ Partial Public Module modGLB
         stNormal = 0
         stLightWeigth = 1
     End Enum
+    ' slab_type, as the reports name it.
+    Public Enum CONCRETE_TYPE
+        CT_NWC = en_slabType.stNormal
+        CT_SLWC = en_slabType.stLightWeigth
+    End Enum
     Public Enum en_FireEuroMeth
         UK_NCCI_Method = 0
         Eurocode_Standard_Method = 1
@@ -71,6 +76,7 @@ Partial Public Module modGLB
     Public Enum reinforcement_type
         rtFibre = 0
         rtMesh = 1
+        RT_MESH = rtMesh
     End Enum
     Public Enum eError
         mesharea_undefined = -2147219500

@@ -1,4 +1,3 @@
-Imports ComSlabController
 
 ' The controller's jobs, run headless through ProjectManager and PRISAVIAManager as the UI calls them.
 <Collection("Program state")>

@@ -3192,7 +3192,7 @@ Partial Public Class PRISAVIA
     ''' <summary>
     ''' The same interface-only access applies to the two SLS stress properties.
     ''' </summary>
-    <ComVisible(True)> Private Property cs_sigma_sag_sls() As Single Implements IGDAClass.cs_sigma_sag_sls
+    <ComVisible(True)> Property cs_sigma_sag_sls() As Single Implements IGDAClass.cs_sigma_sag_sls
         Get
             cs_sigma_sag_sls = modGLB.CS.sigma_sag_sls
         End Get
@@ -3201,7 +3201,7 @@ Partial Public Class PRISAVIA
         End Set
     End Property
 
-    <ComVisible(True)> Private Property cs_sigma_hog_sls() As Single Implements IGDAClass.cs_sigma_hog_sls
+    <ComVisible(True)> Property cs_sigma_hog_sls() As Single Implements IGDAClass.cs_sigma_hog_sls
         Get
             cs_sigma_hog_sls = modGLB.CS.sigma_hog_sls
         End Get

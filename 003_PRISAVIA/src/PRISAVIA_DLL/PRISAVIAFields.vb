@@ -39,6 +39,18 @@ Partial Public Class PRISAVIA
     ' Graphics results filled by CalcGraphics.
     Private tMa(), tVa(), DefTa(), Positiona(), tMPlRda() As Double
 
+    ' Read by the reports.
+    ReadOnly Property VertShear_Vlu() As Single
+        Get
+            Return CSng(rslt_intermediate.EC_NS_slab_Shear_resist_Cross_section.Vlu)
+        End Get
+    End Property
+    ReadOnly Property numOfSpan() As Integer
+        Get
+            Return modGLB.SpanType
+        End Get
+    End Property
+
     ''' <summary>
     ''' Allocates the load tables, empties the fire data and sets the inputs that a caller may
     ''' leave unset: no product version, BS5950, UK locale, the minimum mesh and bar.

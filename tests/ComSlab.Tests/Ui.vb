@@ -1,0 +1,63 @@
+Imports System.Threading
+
+' Window tests run one at a time on a single UI thread with its own message loop, as the program's are.
+<CollectionDefinition("Program state", DisableParallelization:=True)>
+Public Class ProgramStateCollection
+End Class
+
+Friend Module Ui
+    Private ReadOnly m_host As Control = StartHost()
+
+    Private Function StartHost() As Control
+        Dim ready As New ManualResetEvent(False)
+        Dim host As Control = Nothing
+        Dim loopThread As New Thread(Sub()
+                                         host = New Control()
+                                         Dim handle = host.Handle
+                                         ready.Set()
+                                         Application.Run()
+                                     End Sub)
+        loopThread.SetApartmentState(ApartmentState.STA)
+        loopThread.IsBackground = True
+        loopThread.Start()
+        ready.WaitOne()
+        Return host
+    End Function
+
+    Public Sub Run(action As Action)
+        Dim failure As Exception = Nothing
+        m_host.Invoke(Sub()
+                          Try
+                              action()
+                          Catch ex As Exception
+                              failure = ex
+                          End Try
+                      End Sub)
+        If failure IsNot Nothing Then Throw New Exception(failure.ToString(), failure)
+    End Sub
+
+    ' Raises an event of a form from outside, as the form itself would.
+    Public Sub Raise(source As Object, eventName As String)
+        Dim handler = TryCast(source.GetType().GetField(eventName & "Event", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(source), [Delegate])
+        handler?.DynamicInvoke()
+        Application.DoEvents()
+    End Sub
+
+    ' The main window as the program starts it, unlocked as a valid registration unlocks it.
+    Public Function StartUnlocked() As ComSlabApp.MainForm
+        Dim main As New ComSlabApp.MainForm
+        main.Show()
+        Application.DoEvents()
+        Raise(Application.OpenForms.OfType(Of ComSlabApp.Dialogs.RegForms.PackageRegistrationDialog_MelneNia).Single(), "IsValid")
+        Return main
+    End Function
+
+    ' Closes the registration dialog, which ends the main window as at the program's end.
+    Public Sub Close()
+        ProjectManager.ProjectChanged = False
+        For Each f In Application.OpenForms.Cast(Of Form).ToList()
+            f.Close()
+        Next
+        Application.DoEvents()
+    End Sub
+End Module
