@@ -43,6 +43,24 @@ Friend Module Ui
         Application.DoEvents()
     End Sub
 
+    ' Runs an action and answers the message boxes it shows, in turn (OK once the answers run out);
+    ' returns their texts.
+    Public Function Answering(action As Action, ParamArray answers() As DialogResult) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim pending As New Queue(Of DialogResult)(answers)
+        Using timer As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible).ToList()
+                                           texts.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(box)))
+                                           box.DialogResult = If(pending.Count > 0, pending.Dequeue(), DialogResult.OK)
+                                       Next
+                                   End Sub
+            timer.Start()
+            action()
+        End Using
+        Return texts
+    End Function
+
     ' The main window as the program starts it, unlocked as a valid registration unlocks it.
     Public Function StartUnlocked() As ComSlabApp.MainForm
         Dim main As New ComSlabApp.MainForm
