@@ -36,7 +36,7 @@ Namespace Infragistics.Win.UltraWinEditors
     Public Class UltraComboEditor
         Inherits ComboBox
         Implements ISupportInitialize
-        Private src As Object, disp, valMember As String, app As Appearance, hover As Integer = -1
+        Private src As Object, disp, valMember As String, app As Appearance, hover As Integer = -1, binding As Boolean
 
         Public Sub New()
             Items = New ComboItems(Me)
@@ -126,9 +126,11 @@ Namespace Infragistics.Win.UltraWinEditors
             End Set
         End Property
 
-        ' Refills the items from DataSource, then selects the previous value again if it is still there.
+        ' Refills the items from DataSource, then selects the previous value again if it is still there;
+        ' the selection is reported changed only when the value is not the one it was.
         Public Sub DataBind()
             Dim old = Value
+            binding = True
             BeginUpdate()
             MyBase.Items.Clear()
             If src IsNot Nothing Then
@@ -138,6 +140,8 @@ Namespace Infragistics.Win.UltraWinEditors
             End If
             EndUpdate()
             If old IsNot Nothing Then Value = old
+            binding = False
+            If Not Equals(old, Value) Then RaiseEvent SelectionChanged(Me, EventArgs.Empty)
         End Sub
 
         Private Shared Function Member(o As Object, name As String) As Object
@@ -164,7 +168,7 @@ Namespace Infragistics.Win.UltraWinEditors
 
         Protected Overrides Sub OnSelectedIndexChanged(e As EventArgs)
             MyBase.OnSelectedIndexChanged(e)
-            RaiseEvent SelectionChanged(Me, e)
+            If Not binding Then RaiseEvent SelectionChanged(Me, e)
         End Sub
 
         Protected Overrides Sub OnDropDown(e As EventArgs)
