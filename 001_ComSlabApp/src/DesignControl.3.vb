@@ -88,7 +88,7 @@ Partial Public Class DesignControl
         proportionLiveLoadTxt.Text = design.FireDes.Fire_Pro
 
         shearDesignMethodCb.DataSource = ProjectManager.CurrentDesignCode.ShearMethodDefaults.LongitudinalShearMethodList
-        shearDesignMethodCb.DisplayMember = "DislayValue"
+        shearDesignMethodCb.DisplayMember = "DisplayValue"
         shearDesignMethodCb.ValueMember = "Value"
         shearDesignMethodCb.Value = design.FireDes.LongShear_Meth
 

@@ -293,9 +293,9 @@ Partial Public Class StructureControl
             fireResistanceCB.Items.Clear()
 
             If reinType.DisplayValue = "Fibre" Then
-                ' Fibre forces Mesh_Deck under EC or AS/NZS and Fire_Eng otherwise. The period
-                ' list below follows that method.
-                ProjectManager.Project.Design.FireDes.Fire_Meth = CType(IIf(ProjectManager.CurrentDesignCode.IsECOrASNZS(), Enums.Fire_Meth.Mesh_Deck, Enums.Fire_Meth.Fire_Eng), Integer)
+                ' Fibre forces its own method under EC or AS/NZS (2, Fibre + Deck, as the design
+                ' panel does) and Fire_Eng otherwise. The period list below follows that method.
+                ProjectManager.Project.Design.FireDes.Fire_Meth = CType(IIf(ProjectManager.CurrentDesignCode.IsECOrASNZS(), 2, Enums.Fire_Meth.Fire_Eng), Integer)
 
             End If
             'consider fire engineering

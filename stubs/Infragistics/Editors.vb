@@ -141,8 +141,10 @@ Namespace Infragistics.Win.UltraWinEditors
         End Sub
 
         Private Shared Function Member(o As Object, name As String) As Object
-            If o Is Nothing OrElse String.IsNullOrEmpty(name) Then Return o
-            Dim pd = TypeDescriptor.GetProperties(o).Find(name, True)
+            If o Is Nothing OrElse TypeOf o Is String OrElse o.GetType().IsValueType Then Return o
+            ' With no member named, an item shows and holds its first property, as a bound list's first column.
+            Dim props = TypeDescriptor.GetProperties(o)
+            Dim pd = If(String.IsNullOrEmpty(name), If(props.Count > 0, props(0), Nothing), props.Find(name, True))
             Return If(pd Is Nothing, o, pd.GetValue(o))
         End Function
 
@@ -187,7 +189,7 @@ Namespace Infragistics.Win.UltraWinEditors
             e.DrawBackground()
             If e.Index >= 0 Then
                 TextRenderer.DrawText(e.Graphics, MyBase.Items(e.Index).ToString(), e.Font, e.Bounds, e.ForeColor,
-                                      TextFormatFlags.Left Or TextFormatFlags.VerticalCenter Or TextFormatFlags.NoPrefix)
+                                      TextFormatFlags.Left Or TextFormatFlags.VerticalCenter Or TextFormatFlags.SingleLine Or TextFormatFlags.NoPrefix)
             End If
             e.DrawFocusRectangle()
             MyBase.OnDrawItem(e)
