@@ -36,7 +36,7 @@ Namespace Infragistics.Win.UltraWinEditors
     Public Class UltraComboEditor
         Inherits ComboBox
         Implements ISupportInitialize
-        Private src As Object, disp, valMember As String, app As Appearance, hover As Integer = -1
+        Private src As Object, disp, valMember As String, app As Appearance, hover As Integer = -1, binding As Boolean
 
         Public Sub New()
             Items = New ComboItems(Me)
@@ -127,8 +127,10 @@ Namespace Infragistics.Win.UltraWinEditors
         End Property
 
         ' Refills the items from DataSource, then selects the previous value again if it is still there.
+        ' Rebinding is not a choice of the user's, so it raises no SelectionChanged.
         Public Sub DataBind()
             Dim old = Value
+            binding = True
             BeginUpdate()
             MyBase.Items.Clear()
             If src IsNot Nothing Then
@@ -138,6 +140,7 @@ Namespace Infragistics.Win.UltraWinEditors
             End If
             EndUpdate()
             If old IsNot Nothing Then Value = old
+            binding = False
         End Sub
 
         Private Shared Function Member(o As Object, name As String) As Object
@@ -166,7 +169,7 @@ Namespace Infragistics.Win.UltraWinEditors
 
         Protected Overrides Sub OnSelectedIndexChanged(e As EventArgs)
             MyBase.OnSelectedIndexChanged(e)
-            RaiseEvent SelectionChanged(Me, e)
+            If Not binding Then RaiseEvent SelectionChanged(Me, e)
         End Sub
 
         Protected Overrides Sub OnDropDown(e As EventArgs)

@@ -111,17 +111,19 @@ Public Class InputTabsTests
                End Sub)
     End Sub
 
-    ' Eurocode gives a fibre slab its own fire method, which a change of profile keeps.
+    ' A change of profile keeps the fire period chosen, and a fibre slab its own Eurocode fire method.
     <Fact>
-    Public Sub AFibreSlabKeepsItsFireMethodWhenTheProfileChanges()
+    Public Sub AProfileChangeKeepsTheFireDesign()
         Ui.Run(Sub()
                    Dim main = Start()
                    Try
-                       Dim s = main.m_StructureControl
-                       Pick(s.meshOrFiberCbx, "Fibre")
+                       Dim s = main.m_StructureControl, fire = ProjectManager.Project.Design.FireDes
+                       Pick(main.m_DesignControl.fireResistanceCb, "90")
                        Pick(s.sheetingProfileCbx, "MelneNia 80")
-                       Dim fibre = ProjectManager.CurrentDesignCode.GetReinforcementType("Fibre")
-                       Assert.Equal(fibre.FireDesignDefaults.DefaultFireDesignMethod, ProjectManager.Project.Design.FireDes.Fire_Meth)
+                       Assert.Equal(90, fire.Fire_Prd)
+                       Pick(s.meshOrFiberCbx, "Fibre")
+                       Pick(s.sheetingProfileCbx, "MelneNia 60")
+                       Assert.Equal(ProjectManager.CurrentDesignCode.GetReinforcementType("Fibre").FireDesignDefaults.DefaultFireDesignMethod, fire.Fire_Meth)
                        Assert.Equal(3, main.m_DesignControl.fireResistanceCb.Items.Count)
                    Finally
                        Close()
