@@ -126,8 +126,8 @@ Namespace Infragistics.Win.UltraWinEditors
             End Set
         End Property
 
-        ' Refills the items from DataSource, then selects the previous value again if it is still there;
-        ' the selection is reported changed only when the value is not the one it was.
+        ' Refills the items from DataSource, then selects the previous value again if it is still there.
+        ' Rebinding is not a choice of the user's, so it raises no SelectionChanged.
         Public Sub DataBind()
             Dim old = Value
             binding = True
@@ -141,12 +141,13 @@ Namespace Infragistics.Win.UltraWinEditors
             EndUpdate()
             If old IsNot Nothing Then Value = old
             binding = False
-            If Not Equals(old, Value) Then RaiseEvent SelectionChanged(Me, EventArgs.Empty)
         End Sub
 
         Private Shared Function Member(o As Object, name As String) As Object
-            If o Is Nothing OrElse String.IsNullOrEmpty(name) Then Return o
-            Dim pd = TypeDescriptor.GetProperties(o).Find(name, True)
+            If o Is Nothing OrElse TypeOf o Is String OrElse o.GetType().IsValueType Then Return o
+            ' With no member named, an item shows and holds its first property, as a bound list's first column.
+            Dim props = TypeDescriptor.GetProperties(o)
+            Dim pd = If(String.IsNullOrEmpty(name), If(props.Count > 0, props(0), Nothing), props.Find(name, True))
             Return If(pd Is Nothing, o, pd.GetValue(o))
         End Function
 
@@ -191,7 +192,7 @@ Namespace Infragistics.Win.UltraWinEditors
             e.DrawBackground()
             If e.Index >= 0 Then
                 TextRenderer.DrawText(e.Graphics, MyBase.Items(e.Index).ToString(), e.Font, e.Bounds, e.ForeColor,
-                                      TextFormatFlags.Left Or TextFormatFlags.VerticalCenter Or TextFormatFlags.NoPrefix)
+                                      TextFormatFlags.Left Or TextFormatFlags.VerticalCenter Or TextFormatFlags.SingleLine Or TextFormatFlags.NoPrefix)
             End If
             e.DrawFocusRectangle()
             MyBase.OnDrawItem(e)
