@@ -85,12 +85,13 @@ Partial Public Module modGLB
         mk = 0
         PartialInteraction = 1
     End Enum
+    ' The fire checks ask for the fire combination as EC_lc3 (Eurocode) and ECB_Fire (AS/NZS).
     Public Enum en_load_combination
         EC_lc1
         EC_lc2
-        EC_lc3
-        ECB_Fire
         fire
+        EC_lc3 = fire
+        ECB_Fire = fire
         sls_deflection_dynamic
         sls_deflection_imposed_occupancy_partitions
         sls_deflection_imposed_additional_services_screeds_finishes
