@@ -32,7 +32,9 @@ Public Class ReportPreview
         m_canvas.Size = New Size(page.Width + 2 * PageGap, Math.Max(1, m_doc.Pages.Count) * (page.Height + PageGap) + PageGap)
         m_pages.Controls.Add(m_canvas)
         Controls.Add(m_pages)
-        Controls.Add(New ToolStrip(m_printBtn))
+        Dim bar As New ToolStrip
+        bar.Items.Add(m_printBtn)
+        Controls.Add(bar)
     End Sub
 
     ''' <summary>
@@ -76,8 +78,9 @@ Public Class ReportPreview
     End Sub
 
     Private Sub PrintPage(sender As Object, e As PrintPageEventArgs)
-        e.Graphics.TranslateTransform(-e.PageSettings.HardMarginX, -e.PageSettings.HardMarginY)
-        m_doc.RenderPage(e.Graphics, m_printedPage)
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        e.Graphics.TranslateTransform(-e.PageSettings.HardMarginX * 0.72F, -e.PageSettings.HardMarginY * 0.72F)
+        m_doc.RenderPage(e.Graphics, m_printedPage, True)
         m_printedPage += 1
         e.HasMorePages = m_printedPage < m_doc.Pages.Count
     End Sub

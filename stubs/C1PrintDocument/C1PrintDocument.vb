@@ -252,10 +252,15 @@ Namespace C1.C1PrintDocument
 
         ' Draws page index (0-based) with header and footer, one unit a point, from g's current origin onto a
         ' background the caller has painted; a transform already on g (zoom, scroll) applies on top.
-        Public Sub RenderPage(g As Graphics, index As Integer)
+        ' A printer's page (print) is drawn in point units, in which Mono's printing places text right.
+        Public Sub RenderPage(g As Graphics, index As Integer, Optional print As Boolean = False)
             Dim state = g.Save()
-            g.PageUnit = GraphicsUnit.Pixel
-            g.ScaleTransform(g.DpiX / 72, g.DpiY / 72)
+            If print Then
+                g.PageUnit = GraphicsUnit.Point
+            Else
+                g.PageUnit = GraphicsUnit.Pixel
+                g.ScaleTransform(g.DpiX / 72, g.DpiY / 72)
+            End If
             Dim hh, fh As Single
             Dim head = Band(PageHeader, hh), foot = Band(PageFooter, fh)
             Draw(g, head, Left, PageSettings.Margins.Top * 0.72F, index)
@@ -406,7 +411,8 @@ Namespace C1.C1PrintDocument
                     reach(r) = Math.Max(reach(r), r + sr - 1)
                     cells.Add((r, c, sr, sc, cell, th))
                 Next
-                If h(r) = 0 Then h(r) = Measure("X", baseFont, 1000) + pad.T + pad.B
+                ' A row with no cells made in it takes no room (the reports add more rows than they fill).
+                If h(r) = 0 AndAlso rows(r).Cells.Count > 0 Then h(r) = Measure("X", baseFont, 1000) + pad.T + pad.B
             Next
             For Each a In cells.Where(Function(q) q.sr > 1)
                 Dim sum = h.Skip(a.r).Take(a.sr).Sum()
