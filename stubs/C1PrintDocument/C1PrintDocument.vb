@@ -160,11 +160,11 @@ Namespace C1.C1PrintDocument
         Private Shared ReadOnly DefFont As New Font("Arial", 9)
         Private Shared ReadOnly Fonts As New Dictionary(Of Font, Font)
 
-        ' Text is measured as on a 96 dpi screen, the coarsest it is drawn at, so it is not wider when drawn.
+        ' Text is measured in point units, as wide as Mono prints it (its screen drawing is narrower), so it is
+        ' not wider when drawn.
         Private Shared Function MeasureGraphics() As Graphics
             Dim g = Graphics.FromImage(New Bitmap(1, 1))
-            g.PageUnit = GraphicsUnit.Pixel
-            g.ScaleTransform(96 / 72, 96 / 72)
+            g.PageUnit = GraphicsUnit.Point
             Return g
         End Function
 
