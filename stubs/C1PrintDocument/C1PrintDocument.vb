@@ -160,11 +160,11 @@ Namespace C1.C1PrintDocument
         Private Shared ReadOnly DefFont As New Font("Arial", 9)
         Private Shared ReadOnly Fonts As New Dictionary(Of Font, Font)
 
-        ' Text is measured as on a 96 dpi screen, the coarsest it is drawn at, so it is not wider when drawn.
+        ' Text is measured in point units, as wide as Mono prints it (its screen drawing is narrower), so it is
+        ' not wider when drawn.
         Private Shared Function MeasureGraphics() As Graphics
             Dim g = Graphics.FromImage(New Bitmap(1, 1))
-            g.PageUnit = GraphicsUnit.Pixel
-            g.ScaleTransform(96 / 72, 96 / 72)
+            g.PageUnit = GraphicsUnit.Point
             Return g
         End Function
 
@@ -252,10 +252,15 @@ Namespace C1.C1PrintDocument
 
         ' Draws page index (0-based) with header and footer, one unit a point, from g's current origin onto a
         ' background the caller has painted; a transform already on g (zoom, scroll) applies on top.
-        Public Sub RenderPage(g As Graphics, index As Integer)
+        ' A printer's page (print) is drawn in point units, in which Mono's printing places text right.
+        Public Sub RenderPage(g As Graphics, index As Integer, Optional print As Boolean = False)
             Dim state = g.Save()
-            g.PageUnit = GraphicsUnit.Pixel
-            g.ScaleTransform(g.DpiX / 72, g.DpiY / 72)
+            If print Then
+                g.PageUnit = GraphicsUnit.Point
+            Else
+                g.PageUnit = GraphicsUnit.Pixel
+                g.ScaleTransform(g.DpiX / 72, g.DpiY / 72)
+            End If
             Dim hh, fh As Single
             Dim head = Band(PageHeader, hh), foot = Band(PageFooter, fh)
             Draw(g, head, Left, PageSettings.Margins.Top * 0.72F, index)
@@ -406,7 +411,8 @@ Namespace C1.C1PrintDocument
                     reach(r) = Math.Max(reach(r), r + sr - 1)
                     cells.Add((r, c, sr, sc, cell, th))
                 Next
-                If h(r) = 0 Then h(r) = Measure("X", baseFont, 1000) + pad.T + pad.B
+                ' A row with no cells made in it takes no room (the reports add more rows than they fill).
+                If h(r) = 0 AndAlso rows(r).Cells.Count > 0 Then h(r) = Measure("X", baseFont, 1000) + pad.T + pad.B
             Next
             For Each a In cells.Where(Function(q) q.sr > 1)
                 Dim sum = h.Skip(a.r).Take(a.sr).Sum()
