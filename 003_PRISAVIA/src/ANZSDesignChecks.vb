@@ -1114,7 +1114,7 @@ Module ANZSDesignChecks
         Dim Mp1 As Double
         Dim ys_arr As New ArrayList
         Dim Mnet_obj As New PRISAVIA.lorvaraANZSSupportCalcs.lorvara_cls_utils
-        Call ANZSController.runPIMethod(en_load_combination.fire, slab_res3, Mp1, ys_arr, ys_arr, ys_arr, Mp1, Mp1)
+        Call ANZSController.runPIMethod(en_load_combination.ECB_Fire, slab_res3, Mp1, ys_arr, ys_arr, ys_arr, Mp1, Mp1)
         ' Fire design moment is the largest value from the plastic method results.
         Fire.Ma = Mnet_obj.get_maximum_of_arrayList(slab_res3.M_des)
 

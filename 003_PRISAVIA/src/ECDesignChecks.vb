@@ -974,7 +974,7 @@ Module ECDesignChecks
 
         ' One ArrayList receives all three list outputs and Mef is not read. Fire.Ma is the
         ' largest M_des, not the largest magnitude.
-        Call EC3_EC4Controller.runPIMethod(en_load_combination.fire, slab_res3, Mef, str, str, str, dum1, dum2)
+        Call EC3_EC4Controller.runPIMethod(en_load_combination.EC_lc3, slab_res3, Mef, str, str, str, dum1, dum2)
         Fire.Ma = ECPI.get_maximum_of_arrayList(slab_res3.M_des)
 
         ' fck 30 gives fcU 25.5.
