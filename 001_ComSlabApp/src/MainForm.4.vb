@@ -38,8 +38,7 @@ Partial Public Class MainForm
             '' check if template file exist
             ProjectManager.ProjectFilePath = My.MySettings.Default.TemplatePath
             ' When the saved template file is missing, this branch clears the template
-            ' settings and shows a notice. It does not call ProjectManager.newProject, so the
-            ' project currently loaded stays in place.
+            ' settings, shows a notice and loads the factory defaults, as openTemplate does.
             If System.IO.File.Exists(ProjectManager.ProjectFilePath) Then
                 '' load template file
                 openTemplate()
@@ -50,6 +49,7 @@ Partial Public Class MainForm
                 ' skips the template branch and goes straight to the factory path.
                 My.MySettings.Default.TemplatePath = String.Empty
                 MessageBox.Show("Saved file for default values either cannot be found or is corrupt. Factory defaults have been loaded.", "Data Error", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                newProject()
             End If
         Else
             ' Handlers are attached and old results cleared only when

@@ -27,9 +27,13 @@ Public Module MelneNiaResourcesManager
     Public ReadOnly Property ExplorerBarBackground As Color = Color.FromArgb(31, 78, 121)
     Public ReadOnly Property ExplorerBarForeColor As Color = Color.White
 
+    ' The help file, a plain HTML page beside the program, opened by the system's viewer. Mono's
+    ' shell execute can't open a document on Linux, so there the desktop's opener is run with it.
     Public ReadOnly Property MelneNia9_HelpFile As Diagnostics.ProcessStartInfo
         Get
-            Return New Diagnostics.ProcessStartInfo(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MelneNia9.chm")) With {.UseShellExecute = True}
+            Dim file As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MelneNia9.html")
+            If Environment.OSVersion.Platform = PlatformID.Unix Then Return New Diagnostics.ProcessStartInfo("xdg-open", """" & file & """")
+            Return New Diagnostics.ProcessStartInfo(file) With {.UseShellExecute = True}
         End Get
     End Property
 

@@ -123,6 +123,13 @@ Namespace Infragistics.Win.Misc
 
         Public ReadOnly Property ClientArea As Panel
 
+        ' The client area takes the panel's size at once, even while layout is suspended, so that
+        ' the controls the designer placed in it are anchored to the panel's designed size.
+        Protected Overrides Sub OnSizeChanged(e As EventArgs)
+            ClientArea.Bounds = DisplayRectangle
+            MyBase.OnSizeChanged(e)
+        End Sub
+
         Public Property Appearance As Appearance
             Get
                 Return app
