@@ -2,21 +2,9 @@
 <Collection("Program state")>
 Public Class AnalyseTests
 
-    ' The first toolbar or menu item the stand-in built for a tool.
-    Private Shared Function Item(main As ComSlabApp.MainForm, key As String) As ToolStripItem
-        Dim props = main.m_ToolbarsManager.Tools(key).SharedProps
-        Return CType(props.GetType().GetField("Items", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(props), List(Of ToolStripItem)).First()
-    End Function
-
-    ' Clicks a tool as the user does.
-    Private Shared Sub Click(main As ComSlabApp.MainForm, key As String)
-        Item(main, key).PerformClick()
-        Application.DoEvents()
-    End Sub
-
     ' Hovers over a tool; the text the info panel then shows.
     Private Shared Function Hover(main As ComSlabApp.MainForm, key As String) As String
-        Dim it = Item(main, key)
+        Dim it = Ui.Item(main, key)
         GetType(ToolStripItem).GetMethod("OnMouseEnter", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(it, {EventArgs.Empty})
         Return CStr(main.m_infoControl.m_UltraMessageLbl.Value)
     End Function
@@ -26,28 +14,14 @@ Public Class AnalyseTests
         Return {"m_constructionStageTxt", "m_normalStageTxt", "m_ServiceabilityStageTxt", "m_FireStagetxt", "m_maxUnityFactorTxt"}.Select(Function(n) CType(GetType(ComSlabApp.MainForm).GetProperty(n, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(main), Control).Text).ToArray()
     End Function
 
-    ' Starts the main window on a new project of the code, and leaves a project of the default code after.
-    Private Shared Sub WithMainWindow(code As String, job As Action(Of ComSlabApp.MainForm))
-        Ui.Run(Sub()
-                   ControllerTests.NewProjectOf(code)
-                   Dim main = Ui.StartUnlocked()
-                   Try
-                       job(main)
-                   Finally
-                       Ui.Close()
-                       ControllerTests.NewProjectOf(ProjectManager.Defaults.DefaultDesignCode)
-                   End Try
-               End Sub)
-    End Sub
-
     <Theory>
     <InlineData("BS5950")>
     <InlineData("Eurocode")>
     <InlineData("AS/NZS 2327")>
     Public Sub AnalyseFillsTheStageFactorsAndResultsAndALongerSpanRaisesTheMaximum(code As String)
-        WithMainWindow(code, Sub(main)
+        Ui.WithMainWindow(code, Sub(main)
                                  Assert.False(main.m_MainUltraTab.Tabs(3).Enabled)
-                                 Assert.Empty(Ui.Answering(Sub() Click(main, "analyse_sToolBtn")))
+                                 Assert.Empty(Ui.Answering(Sub() Ui.Click(main, "analyse_sToolBtn")))
                                  Dim f = StageTexts(main).Select(Function(t) Double.Parse(t)).ToArray()
                                  Assert.All(f, Sub(x) Assert.InRange(x, 0.01, 1.0))
                                  Assert.Equal(f.Take(4).Max(), f(4))
@@ -62,16 +36,16 @@ Public Class AnalyseTests
                                  main.m_StructureControl.spanLength1Txt.Value = "4.2"
                                  Assert.Equal({"", "", "", "", ""}, StageTexts(main))
                                  Assert.False(main.m_MainUltraTab.Tabs(3).Enabled)
-                                 Ui.Answering(Sub() Click(main, "analyse_sToolBtn"))
+                                 Ui.Answering(Sub() Ui.Click(main, "analyse_sToolBtn"))
                                  Assert.True(Double.Parse(StageTexts(main)(4)) > f(4), StageTexts(main)(4) & " <= " & f(4))
                              End Sub)
     End Sub
 
     <Fact>
     Public Sub InvalidInputsOnlyRefreshTheMessageGrid()
-        WithMainWindow("Eurocode", Sub(main)
+        Ui.WithMainWindow("Eurocode", Sub(main)
                                        main.m_StructureControl.spanLength1Txt.Value = "0"
-                                       Assert.Empty(Ui.Answering(Sub() Click(main, "Analyse")))
+                                       Assert.Empty(Ui.Answering(Sub() Ui.Click(main, "Analyse")))
                                        Assert.Equal({"", "", "", "", ""}, StageTexts(main))
                                        Assert.False(ProjectManager.DoAnalyse)
                                        main.m_MainUltraTab.SelectedTab = main.m_MainUltraTab.Tabs(3)
@@ -83,13 +57,13 @@ Public Class AnalyseTests
 
     <Fact>
     Public Sub CodeAndLocaleToolsSwitchTheProjectAndDropTheResults()
-        WithMainWindow("Eurocode", Sub(main)
-                                       Ui.Answering(Sub() Click(main, "analyse_sToolBtn"))
+        Ui.WithMainWindow("Eurocode", Sub(main)
+                                       Ui.Answering(Sub() Ui.Click(main, "analyse_sToolBtn"))
                                        Assert.True(main.m_MainUltraTab.Tabs(3).Enabled)
                                        ' Cancel keeps the code; OK switches it, and the new code's locale popup alone shows.
-                                       Ui.Answering(Sub() Click(main, "BS5950_toolBtn"), DialogResult.Cancel)
+                                       Ui.Answering(Sub() Ui.Click(main, "BS5950_toolBtn"), DialogResult.Cancel)
                                        Assert.Equal("Eurocode", ProjectManager.CurrentDesignCode.Name)
-                                       Assert.Single(Ui.Answering(Sub() Click(main, "BS5950_toolBtn"), DialogResult.OK))
+                                       Assert.Single(Ui.Answering(Sub() Ui.Click(main, "BS5950_toolBtn"), DialogResult.OK))
                                        Assert.Equal("BS5950", ProjectManager.Project.Job_Props.curProject_iCode)
                                        Assert.Equal("BS5950", ProjectManager.CurrentDesignCode.Name)
                                        Assert.True(main.m_ToolbarsManager.Tools("BS5950_PopUp").SharedProps.Visible)
@@ -97,16 +71,16 @@ Public Class AnalyseTests
                                        Assert.False(main.m_MainUltraTab.Tabs(3).Enabled)
                                        Assert.Equal("", StageTexts(main)(4))
 
-                                       Ui.Answering(Sub() Click(main, "analyse_sToolBtn"))
+                                       Ui.Answering(Sub() Ui.Click(main, "analyse_sToolBtn"))
                                        Assert.True(main.m_MainUltraTab.Tabs(3).Enabled)
                                        Assert.Contains("in accordance with AS/NZS 2327.", Hover(main, "AS/NZS 2327_toolBtn"))
                                        Assert.Contains("available in New Zealand only.", Hover(main, "BS5950_New Zealand_toolBtn"))
-                                       Ui.Answering(Sub() Click(main, "BS5950_New Zealand_toolBtn"), DialogResult.OK)
+                                       Ui.Answering(Sub() Ui.Click(main, "BS5950_New Zealand_toolBtn"), DialogResult.OK)
                                        Assert.Equal("New Zealand", ProjectManager.Project.Job_Props.iLocale)
                                        Assert.Equal("New Zealand", ProjectManager.CurrentLocal.Name)
                                        Assert.Equal(ProjectManager.Defaults.GeneralDefault.ReinforcementDefaults.DefaultNZType, ProjectManager.Project.ComdeckStructure.MeshOrFiber.Mesh_type)
                                        Assert.False(main.m_MainUltraTab.Tabs(3).Enabled)
-                                       Ui.Answering(Sub() Click(main, "analyse_sToolBtn"))
+                                       Ui.Answering(Sub() Ui.Click(main, "analyse_sToolBtn"))
                                        Assert.InRange(Double.Parse(StageTexts(main)(3)), 0.01, 1.0)
                                    End Sub)
     End Sub

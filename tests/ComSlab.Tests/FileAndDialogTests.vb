@@ -6,13 +6,6 @@ Imports ComSlabApp.Dialogs.RegForms
 Public Class FileAndDialogTests
     Private Const Hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
 
-    ' Clicks the menu item of a tool, as the user does.
-    Private Shared Sub Click(main As ComSlabApp.MainForm, key As String)
-        Dim props = main.m_ToolbarsManager.Tools(key).SharedProps
-        CType(props.GetType().GetField("Items", Hidden).GetValue(props), List(Of ToolStripItem)).First().PerformClick()
-        Application.DoEvents()
-    End Sub
-
     ' Runs an action and, once a window of type T (and of that type name) shows, lets answer work on it (once);
     ' a failing answer closes the window and is thrown once the action is over.
     Private Shared Sub Meeting(Of T As Form)(action As Action, answer As Action(Of T), Optional typeName As String = Nothing)
@@ -58,14 +51,14 @@ Public Class FileAndDialogTests
                    Try
                        ProjectManager.Project.ComdeckStructure.Span.Span1 = 3.4
                        ProjectManager.ProjectChanged = True
-                       AnsweringFile(Sub() Click(main, "SaveAs"), file)
+                       AnsweringFile(Sub() Ui.Click(main, "SaveAs"), file)
                        Assert.True(IO.File.Exists(file))
                        Assert.False(ProjectManager.ProjectChanged)
                        Assert.Equal(file, main.m_StatusBar.Panels("FileName").Text)
 
-                       Click(main, "new_toolBtn")
+                       Ui.Click(main, "new_toolBtn")
                        Assert.NotEqual(3.4, ProjectManager.Project.ComdeckStructure.Span.Span1)
-                       AnsweringFile(Sub() Click(main, "open_toolBtn"), file)
+                       AnsweringFile(Sub() Ui.Click(main, "open_toolBtn"), file)
                        Assert.Equal(3.4, ProjectManager.Project.ComdeckStructure.Span.Span1)
                        Assert.Equal("3.4", main.m_StructureControl.spanLength1Txt.Value.ToString())
                        Assert.Equal(file, main.m_StatusBar.Panels("FileName").Text)
@@ -83,10 +76,10 @@ Public Class FileAndDialogTests
                    Try
                        ProjectManager.Project.ComdeckStructure.Span.Span1 = 3.7
                        ProjectManager.ProjectChanged = True
-                       Dim texts = Ui.Answering(Sub() Click(main, "Exit"), DialogResult.Cancel)
+                       Dim texts = Ui.Answering(Sub() Ui.Click(main, "Exit"), DialogResult.Cancel)
                        Assert.Equal({"Do you want to save changes to the current project?"}, texts)
                        Assert.True(main.Visible)
-                       Ui.Answering(Sub() Click(main, "open_toolBtn"), DialogResult.Cancel)
+                       Ui.Answering(Sub() Ui.Click(main, "open_toolBtn"), DialogResult.Cancel)
                        Assert.Equal(3.7, ProjectManager.Project.ComdeckStructure.Span.Span1)
                        Assert.True(ProjectManager.ProjectChanged)
                    Finally
@@ -103,9 +96,9 @@ Public Class FileAndDialogTests
                    Dim main = Ui.StartUnlocked()
                    Try
                        ProjectManager.ProjectFilePath = file
-                       Click(main, "save_toolBtn")
+                       Ui.Click(main, "save_toolBtn")
                        Dim shown As String = Nothing
-                       Dim texts = Ui.Answering(Sub() Meeting(Of ComSlabApp.JobPropertyForm)(Sub() Click(main, "property_toolBtn"),
+                       Dim texts = Ui.Answering(Sub() Meeting(Of ComSlabApp.JobPropertyForm)(Sub() Ui.Click(main, "property_toolBtn"),
                                                     Sub(f)
                                                         shown = f.filePathTxt.Text & "|" & f.formatTxt.Text
                                                         f.clientNameTxt.Text = "Client A"
@@ -140,8 +133,8 @@ Public Class FileAndDialogTests
                    Try
                        ProjectManager.Project.ComdeckStructure.Span.Span1 = 3.9
                        ProjectManager.ProjectFilePath = file
-                       Click(main, "Save")
-                       Dim texts = Ui.Answering(Sub() Meeting(Of ComSlabApp.PreferencesForm)(Sub() Click(main, "Preferences"),
+                       Ui.Click(main, "Save")
+                       Dim texts = Ui.Answering(Sub() Meeting(Of ComSlabApp.PreferencesForm)(Sub() Ui.Click(main, "Preferences"),
                                                     Sub(f)
                                                         CType(f.Controls.Find("fromTemplateRd", True).Single(), RadioButton).Checked = True
                                                         AnsweringFile(Sub() CType(f.Controls.Find("m_btnBrowse", True).Single(), Button).PerformClick(), file)
@@ -153,11 +146,11 @@ Public Class FileAndDialogTests
                        Assert.False(ProjectManager._rpu.GetUpdateMode)
                        Assert.Equal(file, ComSlabApp.My.MySettings.Default.TemplatePath)
 
-                       Click(main, "new_toolBtn")
+                       Ui.Click(main, "new_toolBtn")
                        Assert.Equal(3.9, ProjectManager.Project.ComdeckStructure.Span.Span1)
                        Assert.Equal("", ProjectManager.ProjectFilePath)
                        IO.File.Delete(file)
-                       texts = Ui.Answering(Sub() Click(main, "New"))
+                       texts = Ui.Answering(Sub() Ui.Click(main, "New"))
                        Assert.Equal({"Saved file for default values either cannot be found or is corrupt. Factory defaults have been loaded."}, texts)
                        Assert.NotEqual(3.9, ProjectManager.Project.ComdeckStructure.Span.Span1)
                        Assert.False(ComSlabApp.My.MySettings.Default.UseTemplate)
@@ -177,7 +170,7 @@ Public Class FileAndDialogTests
                        ProjectManager._rpu.RegisterSoftware("someone@example.com", False)
                        Dim shown As String() = Nothing
                        Dim okInside As Boolean
-                       Meeting(Of ComSlabApp.AboutMelneNiaForm)(Sub() Click(main, "AboutComdeck"),
+                       Meeting(Of ComSlabApp.AboutMelneNiaForm)(Sub() Ui.Click(main, "AboutComdeck"),
                            Sub(f)
                                shown = {f.appVer.Text, f.engVer.Text, f.GraphVer.Text, f.OwnerLbl.Text, f.lblContactEmail.Text, f.lblContactPhone.Text}
                                okInside = f.ClientRectangle.Contains(f.RectangleToClient(f.OKButton.RectangleToScreen(f.OKButton.ClientRectangle)))

@@ -4,23 +4,8 @@
 <Collection("Program state")>
 Public Class ReportTests
 
-    Private Shared Function Strips(c As Control) As IEnumerable(Of ToolStrip)
-        Return If(TypeOf c Is ToolStrip, {DirectCast(c, ToolStrip)}, {}).Concat(c.Controls.Cast(Of Control).SelectMany(AddressOf Strips))
-    End Function
-
-    ' Clicks the menu or toolbar item reached by the captions given.
-    Private Shared Sub Click(main As Form, ParamArray path() As String)
-        Dim it As ToolStripItem = Nothing, items = Strips(main).SelectMany(Function(s) s.Items.Cast(Of ToolStripItem))
-        For k = 0 To path.Length - 1
-            it = items.First(Function(i) i.Text = path(k) AndAlso i.Available AndAlso (k = path.Length - 1 OrElse TypeOf i Is ToolStripDropDownItem))
-            If TypeOf it Is ToolStripDropDownItem Then items = DirectCast(it, ToolStripDropDownItem).DropDownItems.Cast(Of ToolStripItem)
-        Next
-        Assert.True(it.Enabled, String.Join(" > ", path) & " is disabled")
-        it.PerformClick()
-    End Sub
-
     ' Runs a click that shows the report preview; returns the text of the document shown, once it has pages.
-    Private Shared Function Preview(main As Form, ParamArray path() As String) As String
+    Private Shared Function Preview(main As ComSlabApp.MainForm, key As String) As String
         Dim text As String = Nothing
         Using timer As New Timer With {.Interval = 100}
             AddHandler timer.Tick, Sub()
@@ -30,7 +15,7 @@ Public Class ReportTests
                                        p.Close()
                                    End Sub
             timer.Start()
-            Ui.Answering(Sub() Click(main, path))
+            Ui.Answering(Sub() Ui.Click(main, key))
         End Using
         Assert.NotNull(text)
         Return text
@@ -41,45 +26,33 @@ Public Class ReportTests
     <InlineData("Eurocode", "Section Designed to Eurocodes")>
     <InlineData("AS/NZS 2327", "Section Designed to AS/NZS 2327")>
     Public Sub SummaryAndFullReportShowTheProjectsFigures(code As String, note As String)
-        Ui.Run(Sub()
-                   ControllerTests.NewProjectOf(code)
-                   Dim main = Ui.StartUnlocked()
-                   Try
-                       ProjectManager.Project.Job_Props.Reference = "JR-4711"
-                       ProjectManager.Project.ComdeckStructure.Span.Span1 = 3.15
-                       Ui.Answering(Sub() Click(main, "Analysis", "Analyse"))
-                       Assert.True(ProjectManager.FireUnityFactor > 0)
-                       Dim summary = Preview(main, "File", "Print Preview", "Summary")
-                       Dim full = Preview(main, "File", "Print Preview", "Full Report")
-                       For Each rep In {summary, full}
-                           Assert.Contains(note, rep)
-                           Assert.Contains("JR-4711", rep)
-                           Assert.Contains("3.15 m", rep)
-                           Assert.Contains(ProjectManager.ConstructionUnityFactor.ToString("0.00"), rep)
-                           Assert.Contains(ProjectManager.FireUnityFactor.ToString("0.00"), rep)
-                       Next
-                       Assert.True(full.Length > 2 * summary.Length)
-                   Finally
-                       Ui.Close()
-                   End Try
-               End Sub)
+        Ui.WithMainWindow(code, Sub(main)
+                   ProjectManager.Project.Job_Props.Reference = "JR-4711"
+                   ProjectManager.Project.ComdeckStructure.Span.Span1 = 3.15
+                   Ui.Answering(Sub() Ui.Click(main, "Analyse"))
+                   Assert.True(ProjectManager.FireUnityFactor > 0)
+                   Dim summary = Preview(main, "SummaryPreview")
+                   Dim full = Preview(main, "FullPreview")
+                   For Each rep In {summary, full}
+                       Assert.Contains(note, rep)
+                       Assert.Contains("JR-4711", rep)
+                       Assert.Contains("3.15 m", rep)
+                       Assert.Contains(ProjectManager.ConstructionUnityFactor.ToString("0.00"), rep)
+                       Assert.Contains(ProjectManager.FireUnityFactor.ToString("0.00"), rep)
+                   Next
+                   Assert.True(full.Length > 2 * summary.Length)
+                              End Sub)
     End Sub
 
     <Fact>
     Public Sub AReportAfterAChangedInputShowsTheNewAnalysis()
-        Ui.Run(Sub()
-                   ControllerTests.NewProjectOf("Eurocode")
-                   Dim main = Ui.StartUnlocked()
-                   Try
-                       Ui.Answering(Sub() Click(main, "Analysis", "Analyse"))
-                       Dim before = ProjectManager.MaxUnityFactor
-                       ProjectManager.Project.ComdeckStructure.Span.Span1 = 3.6
-                       Dim rep = Preview(main, "Print Preview", "Summary")
-                       Assert.Contains("3.60 m", rep)
-                       Assert.True(ProjectManager.MaxUnityFactor > before)
-                   Finally
-                       Ui.Close()
-                   End Try
-               End Sub)
+        Ui.WithMainWindow("Eurocode", Sub(main)
+                   Ui.Answering(Sub() Ui.Click(main, "Analyse"))
+                   Dim before = ProjectManager.MaxUnityFactor
+                   ProjectManager.Project.ComdeckStructure.Span.Span1 = 3.6
+                   Dim rep = Preview(main, "SummaryPreview")
+                   Assert.Contains("3.60 m", rep)
+                   Assert.True(ProjectManager.MaxUnityFactor > before)
+                              End Sub)
     End Sub
 End Class

@@ -70,6 +70,32 @@ Friend Module Ui
         Return main
     End Function
 
+    ' Starts the main window on a new project of the code, and leaves a project of the default code after.
+    Public Sub WithMainWindow(code As String, job As Action(Of ComSlabApp.MainForm))
+        Run(Sub()
+                ControllerTests.NewProjectOf(code)
+                Dim main = StartUnlocked()
+                Try
+                    job(main)
+                Finally
+                    Close()
+                    ControllerTests.NewProjectOf(ProjectManager.Defaults.DefaultDesignCode)
+                End Try
+            End Sub)
+    End Sub
+
+    ' The first menu or toolbar item the toolbars manager built for a tool.
+    Public Function Item(main As ComSlabApp.MainForm, key As String) As ToolStripItem
+        Dim props = main.m_ToolbarsManager.Tools(key).SharedProps
+        Return CType(props.GetType().GetField("Items", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(props), List(Of ToolStripItem)).First()
+    End Function
+
+    ' Clicks a tool as the user does.
+    Public Sub Click(main As ComSlabApp.MainForm, key As String)
+        Item(main, key).PerformClick()
+        Application.DoEvents()
+    End Sub
+
     ' Closes the registration dialog, which ends the main window as at the program's end.
     Public Sub Close()
         ProjectManager.ProjectChanged = False
