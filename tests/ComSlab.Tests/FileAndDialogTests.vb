@@ -32,8 +32,13 @@ Public Class FileAndDialogTests
     Private Shared Sub AnsweringFile(action As Action, path As String)
         Meeting(Of Form)(action, Sub(f)
                                      Dim dlg = f.GetType().GetField("owner", Hidden).GetValue(f)
-                                     CType(GetType(FileDialog).GetField("fileNameComboBox", Hidden).GetValue(dlg), ComboBox).Text = path
-                                     CType(GetType(FileDialog).GetField("openSaveButton", Hidden).GetValue(dlg), Button).PerformClick()
+                                     Dim box = CType(GetType(FileDialog).GetField("fileNameComboBox", Hidden).GetValue(dlg), ComboBox)
+                                     Dim openSave = CType(GetType(FileDialog).GetField("openSaveButton", Hidden).GetValue(dlg), Button)
+                                     ' The folder first, then the name: the dialog may open in a folder that is gone.
+                                     For Each part In {IO.Path.GetDirectoryName(path), IO.Path.GetFileName(path)}
+                                         box.Text = part
+                                         openSave.PerformClick()
+                                     Next
                                  End Sub, "DialogForm")
     End Sub
 
