@@ -17,7 +17,7 @@ Public Module MessageManager
     Public Property ErrorList As List(Of ErrorMessage)
         Get
             If m_errorList IsNot Nothing Then Return m_errorList
-            Return StructureErrorList.Concat(LoadingErrorList).Concat(DesignErrorList).ToList()
+            Return AllMessages()
         End Get
         Set(value As List(Of ErrorMessage))
             m_errorList = value
@@ -41,8 +41,11 @@ Public Module MessageManager
         Return HasType(list, ErrorMessage.ErrorType.Warning)
     End Function
     Private Function HasType(ByVal list As List(Of ErrorMessage), ByVal type As ErrorMessage.ErrorType) As Boolean
-        If list Is Nothing Then list = StructureErrorList.Concat(LoadingErrorList).Concat(DesignErrorList).ToList()
+        If list Is Nothing Then list = AllMessages()
         Return list.Any(Function(m) m.Type = type.ToString())
+    End Function
+    Private Function AllMessages() As List(Of ErrorMessage)
+        Return StructureErrorList.Concat(LoadingErrorList).Concat(DesignErrorList).ToList()
     End Function
 End Module
 
