@@ -248,7 +248,7 @@ Public Class CrossSectionGraph
     Public Sub showGraph()
 
         If ProjectManager.Project.ComdeckStructure.MeshOrFiber.Mesh_layer = "1" Then
-            Me.meshCoverTxt.Text = ProjectManager.Project.ComdeckStructure.MeshOrFiber.Mesh_cover.ToString() + " mm cover to " + ProjectManager.Project.ComdeckStructure.MeshOrFiber.Mesh_type + "mesh."
+            Me.meshCoverTxt.Text = ProjectManager.Project.ComdeckStructure.MeshOrFiber.Mesh_cover.ToString() + " mm cover to " + ProjectManager.Project.ComdeckStructure.MeshOrFiber.Mesh_type + " mesh."
         Else
             Me.meshCoverTxt.Text = ProjectManager.Project.ComdeckStructure.MeshOrFiber.Mesh_cover.ToString() + " mm cover to 2 x " + ProjectManager.Project.ComdeckStructure.MeshOrFiber.Mesh_type + " mesh."
         End If
@@ -760,9 +760,9 @@ Public Class CrossSectionGraph
 
     Private Sub AddEvents()
 
-        DrawingCanvas.InputEventManager.Click = CType([Delegate].Combine(DrawingCanvas.InputEventManager.KeyDown, New GLib.GDrawing.ClickDelegate(AddressOf OnCanvasClick)), GLib.GDrawing.ClickDelegate)
-        DrawingCanvas.InputEventManager.MouseMove = CType([Delegate].Combine(DrawingCanvas.InputEventManager.MouseMove, New GLib.GDrawing.MouseMoveDelegate(AddressOf OnCanvasMouseMove)), GLib.GDrawing.MouseMoveDelegate)
-        DrawingCanvas.InputEventManager.MouseLeave = CType([Delegate].Combine(DrawingCanvas.InputEventManager.MouseLeave, New GLib.GDrawing.MouseLeaveDelegate(AddressOf onCanvasMouseLeave)), GLib.GDrawing.MouseLeaveDelegate)
+        DrawingCanvas.InputEventManager.Click = CType([Delegate].Combine([Delegate].Remove(DrawingCanvas.InputEventManager.Click, New GLib.GDrawing.ClickDelegate(AddressOf OnCanvasClick)), New GLib.GDrawing.ClickDelegate(AddressOf OnCanvasClick)), GLib.GDrawing.ClickDelegate)
+        DrawingCanvas.InputEventManager.MouseMove = CType([Delegate].Combine([Delegate].Remove(DrawingCanvas.InputEventManager.MouseMove, New GLib.GDrawing.MouseMoveDelegate(AddressOf OnCanvasMouseMove)), New GLib.GDrawing.MouseMoveDelegate(AddressOf OnCanvasMouseMove)), GLib.GDrawing.MouseMoveDelegate)
+        DrawingCanvas.InputEventManager.MouseLeave = CType([Delegate].Combine([Delegate].Remove(DrawingCanvas.InputEventManager.MouseLeave, New GLib.GDrawing.MouseLeaveDelegate(AddressOf onCanvasMouseLeave)), New GLib.GDrawing.MouseLeaveDelegate(AddressOf onCanvasMouseLeave)), GLib.GDrawing.MouseLeaveDelegate)
 
     End Sub
 
@@ -895,7 +895,7 @@ Public Class CrossSectionGraph
             val = 2
         ElseIf val = 1 Then
             val = 2.8
-        ElseIf val = 1.2 OrElse val = 1.25 Then
+        ElseIf val = 1.2 Then
             val = 3.1
         ElseIf val = 1.25 Then
             val = 3
