@@ -13,6 +13,7 @@ Partial Public Class DesignControl
 #End Region
 
 #Region "Member Variables"
+    Private _promptingForValue As Boolean
 
 
 #End Region
@@ -373,13 +374,13 @@ Partial Public Class DesignControl
             Me.fireDesignMethodCb.DisplayMember = "DisplayValue"
             Me.fireDesignMethodCb.ValueMember = "Value"
             Me.fireDesignMethodCb.DataBind()
-            Me.fireDesignMethodCb.Value = ProjectManager.Project.Design.FireDes.Fire_Meth
             Me.fireResistanceCb.Items.Clear()
             If reinft.DisplayValue = "Fibre" Then
                 ' Under Eurocode or AS/NZS, fibre is forced to method 2, and to method 1
                 ' otherwise. The period list below is read from this updated value.
                 ProjectManager.Project.Design.FireDes.Fire_Meth = IIf(ProjectManager.CurrentDesignCode.IsECOrASNZS, 2, 1)
             End If
+            Me.fireDesignMethodCb.Value = ProjectManager.Project.Design.FireDes.Fire_Meth
 
             Me.fireResistanceCb.DataSource = reinft.GetFireDesignMethod(ProjectManager.Project.Design.FireDes.Fire_Meth).FireResistancePeriodList
             Me.fireResistanceCb.DisplayMember = "DisplayValue"
@@ -507,12 +508,18 @@ Partial Public Class DesignControl
 
         Try
             Dim TxtBox As Global.Infragistics.Win.UltraWinEditors.UltraTextEditor = sender
+            If _promptingForValue Then Exit Sub
             ' A lone "." counts as empty as well as a blank box.
             If TxtBox.Text = "." Or TxtBox.Text = "" Then
-                MsgBox("Please enter a value for this field")
-                ' The modal prompt closes before focus is returned, so the user lands back in the
-                ' same field.
-                TxtBox.Focus()
+                _promptingForValue = True
+                Try
+                    MsgBox("Please enter a value for this field")
+                    ' The modal prompt closes before focus is returned, so the user lands back in the
+                    ' same field.
+                    TxtBox.Focus()
+                Finally
+                    _promptingForValue = False
+                End Try
             Else
 
                 Exit Sub
