@@ -1077,9 +1077,9 @@ Public Class GeneralArrangementGraph
     ''' alongside any others already attached.
     ''' </summary>
     Private Sub AddEvents()
-        DrawingCanvas.InputEventManager.Click = DirectCast([Delegate].Combine(DrawingCanvas.InputEventManager.KeyDown, New GLib.GDrawing.ClickDelegate(AddressOf OnCanvasClick)), GLib.GDrawing.ClickDelegate)
-        DrawingCanvas.InputEventManager.MouseMove = DirectCast([Delegate].Combine(DrawingCanvas.InputEventManager.MouseMove, New GLib.GDrawing.MouseMoveDelegate(AddressOf OnCanvasMouseMove)), GLib.GDrawing.MouseMoveDelegate)
-        DrawingCanvas.InputEventManager.MouseLeave = DirectCast([Delegate].Combine(DrawingCanvas.InputEventManager.MouseLeave, New GLib.GDrawing.MouseLeaveDelegate(AddressOf onCanvasMouseLeave)), GLib.GDrawing.MouseLeaveDelegate)
+        DrawingCanvas.InputEventManager.Click = DirectCast([Delegate].Combine([Delegate].Remove(DrawingCanvas.InputEventManager.Click, New GLib.GDrawing.ClickDelegate(AddressOf OnCanvasClick)), New GLib.GDrawing.ClickDelegate(AddressOf OnCanvasClick)), GLib.GDrawing.ClickDelegate)
+        DrawingCanvas.InputEventManager.MouseMove = DirectCast([Delegate].Combine([Delegate].Remove(DrawingCanvas.InputEventManager.MouseMove, New GLib.GDrawing.MouseMoveDelegate(AddressOf OnCanvasMouseMove)), New GLib.GDrawing.MouseMoveDelegate(AddressOf OnCanvasMouseMove)), GLib.GDrawing.MouseMoveDelegate)
+        DrawingCanvas.InputEventManager.MouseLeave = DirectCast([Delegate].Combine([Delegate].Remove(DrawingCanvas.InputEventManager.MouseLeave, New GLib.GDrawing.MouseLeaveDelegate(AddressOf onCanvasMouseLeave)), New GLib.GDrawing.MouseLeaveDelegate(AddressOf onCanvasMouseLeave)), GLib.GDrawing.MouseLeaveDelegate)
     End Sub
     ''' <summary>
     ''' Highlights only the support width and first two span dimensions in red and shows a hand
@@ -1124,8 +1124,8 @@ Public Class GeneralArrangementGraph
             RaiseEvent SetFocus("suppWidth")
         ElseIf e.PickedElement Is side1Dim Then
             RaiseEvent SetFocus("side1")
-        ElseIf e.PickedElement Is side2Dim Then
-            If ProjectManager.Project.ComdeckStructure.Span.SpanType <> 0 Then
+        ElseIf e.PickedElement IsNot Nothing AndAlso e.PickedElement Is side2Dim Then
+            If ProjectManager.Project.ComdeckStructure.Span.SpanType <> 2 Then
                 RaiseEvent SetFocus("side1")
             Else
                 RaiseEvent SetFocus("side2")
