@@ -42,6 +42,10 @@ Public Class GraphicalControl
     Public Sub UpdateCrossSectionGraph()
         ' Replacing the instance first makes the show call skip creation, so the handler must be
         ' attached here.
+        If m_crossSectionGraph IsNot Nothing Then
+            RemoveHandler m_crossSectionGraph.SetFocus, AddressOf getFocus
+            m_crossSectionGraph.Dispose()
+        End If
         m_crossSectionGraph = New CrossSectionGraph()
         AddHandler m_crossSectionGraph.SetFocus, AddressOf getFocus
         ShowCrossSectionGraph()
@@ -64,6 +68,10 @@ Public Class GraphicalControl
     End Sub
 
     Public Sub UpdateGeneralArrangementGraph()
+        If m_generalArrangementGraph IsNot Nothing Then
+            RemoveHandler m_generalArrangementGraph.SetFocus, AddressOf getFocus
+            m_generalArrangementGraph.Dispose()
+        End If
         m_generalArrangementGraph = New GeneralArrangementGraph()
         AddHandler m_generalArrangementGraph.SetFocus, AddressOf getFocus
         ShowGeneralArrangementGraph()
@@ -83,6 +91,7 @@ Public Class GraphicalControl
 
     End Sub
     Public Sub UpdateLoadingGraph()
+        If m_loadingGraph IsNot Nothing Then m_loadingGraph.Dispose()
         m_loadingGraph = New LoadingGraph()
         ShowLoadingGraph()
     End Sub
