@@ -53,8 +53,8 @@ Public Class JobPropertyForm
                 fileSizeTxt.Text = (fileInfo.Length / 1000).ToString + " KB"
                 formatTxt.Text = "XML version 1.0"
                 createusingtxt.Text = ComSlabRes.MelneNiaResourcesManager.MainInterfaceTitle + " version " + ComSlabRes.MelneNiaResourcesManager.Version
-                dateCreatedtxt.Text = fileInfo.CreationTime.ToString("dd MMM yyyy, hh:mm")
-                dateModifiedTxt.Text = fileInfo.LastWriteTime.ToString("dd MMM yyyy, hh:mm")
+                dateCreatedtxt.Text = fileInfo.CreationTime.ToString("dd MMM yyyy, HH:mm")
+                dateModifiedTxt.Text = fileInfo.LastWriteTime.ToString("dd MMM yyyy, HH:mm")
             End If
         End If
     End Sub
@@ -84,6 +84,16 @@ Public Class JobPropertyForm
                 ' doesn't raise the warning again.
                 standardCb.Text = m_Data.curProject_iCode
                 AddHandler standardCb.SelectionChanged, AddressOf m_cbStandard_SelectedIndexChanged
+                If CodeChanged Then
+                    RemoveHandler localCb.SelectionChanged, AddressOf m_cbStandard_SelectedIndexChanged
+                    localCb.DataSource = ProjectManager.Defaults.GetDesignCode(m_Data.curProject_iCode).LocalesList
+                    localCb.DisplayMember = "Name"
+                    localCb.ValueMember = "Name"
+                    localCb.Text = m_Data.iLocale
+                    AddHandler localCb.SelectionChanged, AddressOf m_cbStandard_SelectedIndexChanged
+                    CodeChanged = False
+                    LocaleChanged = False
+                End If
             Else
                 ' Detached while the locale list is rebuilt and the default is set, so those
                 ' changes don't raise the locale warning as well.
@@ -104,8 +114,9 @@ Public Class JobPropertyForm
                 RemoveHandler localCb.SelectionChanged, AddressOf m_cbStandard_SelectedIndexChanged
                 localCb.Text = m_Data.iLocale
                 AddHandler localCb.SelectionChanged, AddressOf m_cbStandard_SelectedIndexChanged
+            Else
+                LocaleChanged = True
             End If
-            LocaleChanged = True
         End If
     End Sub
     Private Sub cancelBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cancelBtn.Click
@@ -164,53 +175,53 @@ Public Class JobPropertyForm
     Private Sub showLocalMsg(ByVal text As String)
         Dim msg As String = "<span style='font-family:Tahoma;font-size:10pt;font-weight:bold'>Locale:</span><br/>"
         If ComSlabRes.MelneNiaResourcesManager.Client = ComSlabRes.SciMelneNiaUIClient.SciComSlab Then
-            ' Locale notes are matched by position in the current design code's list, so they
+            ' Locale notes are matched by position in the list of the code selected in this dialog, so they
             ' depend on the order of that list. This client uses at most four entries under
             ' Eurocode and two under BS5950; the other branch uses up to five and three. A name
             ' with no match shows only the heading.
-            If ProjectManager.CurrentDesignCode.Name = "BS5950" Then
-                If text = ProjectManager.CurrentDesignCode.LocalesList(0).Name Then
+            If standardCb.Text = "BS5950" Then
+                If IsLocaleAt(text, 0) Then
                     msg += "Profile range available in New Zealand only."
-                ElseIf text = ProjectManager.CurrentDesignCode.LocalesList(1).Name Then
+                ElseIf IsLocaleAt(text, 1) Then
                     msg += "Profile range applicable to regions excluding UK and New Zealand."
                 End If
-            ElseIf ProjectManager.CurrentDesignCode.Name = "Eurocode" Then
-                If text = ProjectManager.CurrentDesignCode.LocalesList(0).Name Then
+            ElseIf standardCb.Text = "Eurocode" Then
+                If IsLocaleAt(text, 0) Then
                     msg += "Profile range available in New Zealand only, design to UK National Annexes."
-                ElseIf text = ProjectManager.CurrentDesignCode.LocalesList(1).Name Then
+                ElseIf IsLocaleAt(text, 1) Then
                     msg += "Profile range applicable to regions excluding UK and New Zealand, design to UK National Annexes."
-                ElseIf text = ProjectManager.CurrentDesignCode.LocalesList(2).Name Then
+                ElseIf IsLocaleAt(text, 2) Then
                     msg += "Profile range available in Ireland, design carried out to Ireland()'s National Annexes."
-                ElseIf text = ProjectManager.CurrentDesignCode.LocalesList(3).Name Then
+                ElseIf IsLocaleAt(text, 3) Then
                     msg += "Profile range available in the Netherlands, design carried out to Netherlands’ National Annexes."
                 End If
             End If
         Else
-            If ProjectManager.CurrentDesignCode.Name = "BS5950" Then
-                If text = ProjectManager.CurrentDesignCode.LocalesList(0).Name Then
+            If standardCb.Text = "BS5950" Then
+                If IsLocaleAt(text, 0) Then
                     msg += "Profile range available in the UK only."
-                ElseIf text = ProjectManager.CurrentDesignCode.LocalesList(1).Name Then
+                ElseIf IsLocaleAt(text, 1) Then
                     msg += "Profile range available in New Zealand only."
-                ElseIf text = ProjectManager.CurrentDesignCode.LocalesList(2).Name Then
+                ElseIf IsLocaleAt(text, 2) Then
                     msg += "Profile range applicable to regions excluding UK and New Zealand."
                 End If
 
             Else
-                If text = ProjectManager.CurrentDesignCode.LocalesList(0).Name Then
+                If IsLocaleAt(text, 0) Then
                     msg += "Profile range available in the UK only, design to UK National Annexes."
 
-                ElseIf text = ProjectManager.CurrentDesignCode.LocalesList(1).Name Then
+                ElseIf IsLocaleAt(text, 1) Then
 
                     msg += "Profile range available in New Zealand only, design to UK National Annexes."
 
-                ElseIf text = ProjectManager.CurrentDesignCode.LocalesList(2).Name Then
+                ElseIf IsLocaleAt(text, 2) Then
 
                     msg += "Profile range applicable to regions excluding UK and New Zealand, design to UK National Annexes."
 
-                ElseIf text = ProjectManager.CurrentDesignCode.LocalesList(3).Name Then
+                ElseIf IsLocaleAt(text, 3) Then
                     msg += "Profile range available in Ireland, design carried out to Ireland()'s National Annexes."
 
-                ElseIf text = ProjectManager.CurrentDesignCode.LocalesList(4).Name Then
+                ElseIf IsLocaleAt(text, 4) Then
                     msg += "Profile range available in the Netherlands, design carried out to Netherlands’ National Annexes."
 
                 End If
@@ -218,6 +229,11 @@ Public Class JobPropertyForm
         End If
         RaiseEvent ShowMessage(msg)
     End Sub
+    Private Function IsLocaleAt(ByVal text As String, ByVal index As Integer) As Boolean
+        ' Compares against the locale list of the code selected in this dialog.
+        If index >= ProjectManager.Defaults.GetDesignCode(standardCb.Text).LocalesList.Count Then Return False
+        Return text = ProjectManager.Defaults.GetDesignCode(standardCb.Text).LocalesList(index).Name
+    End Function
     Private Sub standardCb_MouseEnterElement(ByVal sender As Object, ByVal e As Infragistics.Win.UIElementEventArgs) Handles standardCb.MouseEnterElement
         ' Uses the context of the element under the mouse, so the note can describe a list item
         ' before it is selected.
