@@ -320,6 +320,7 @@ Partial Public Class LoadingControl
                 newload.Number = loading.PerpendicularLoads.Count + 1
                 loading.PerpendicularLoads.Add(newload)
             Next
+            ValidationManager.validatePerpendicularLoadTable()
 
         ElseIf CountChange < 0 Then
             For counter As Integer = 1 To Math.Abs(CountChange)
