@@ -248,7 +248,7 @@ Partial Public Class LoadingControl
 
                 MsgBox("Please enter a value for this field")
                 ' Focus goes back to the box, so the user is asked again until it holds a value.
-                txtBox.Focus()
+                Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(Sub() txtBox.Focus()))
 
             Else
 
