@@ -119,6 +119,7 @@ Public Class LoadingGraph : Inherits UserControl
         ' The dashed line at x = 4.8 marks the inner face of the left support, just inside the
         ' slab start at x = 5.
         Dim l1 As GLine = GLine.CreateLine()
+        DrawingCanvas.AddChild(l1)
         l1.SetStartPoint(4.8, 5)
         l1.SetEndPoint(4.8, 95)
         l1.Pen = New Pen(Color.Black, 0.5)
@@ -163,6 +164,7 @@ Public Class LoadingGraph : Inherits UserControl
 
         ' Mirrors the left dashed line: 205.2 sits just past the slab end at x = 205.
         Dim l2 As GLine = GLine.CreateLine()
+        DrawingCanvas.AddChild(l2)
         l2.SetStartPoint(205.2, 5)
         l2.SetEndPoint(205.2, 95)
         l2.Pen = New Pen(Color.Black, 0.5)
