@@ -224,6 +224,7 @@ Partial Public Class MainForm
             Dim AboutFrm As New AboutMelneNiaForm
 
             AboutFrm.ShowDialog()
+            AboutFrm.Dispose()
 
         ElseIf e.Tool.Key = "SummaryPreview" Or e.Tool.Key = "FullPreview" Or e.Tool.Key = "SummaryPrint" Or e.Tool.Key = "FullPrint" Then    'Report Generation
             ' If report data fails for one of the three named codes, a message is shown and the
@@ -254,6 +255,7 @@ Partial Public Class MainForm
             Dim Rep As New ReportPreview(repData)
             If e.Tool.Key = "SummaryPreview" Or e.Tool.Key = "FullPreview" Then
                 Rep.ShowDialog()
+                Rep.Dispose()
             Else
                 ' The print keys send the report straight to the printer without showing the
                 ' preview.
