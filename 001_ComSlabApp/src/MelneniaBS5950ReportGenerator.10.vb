@@ -36,8 +36,10 @@ Partial Public Class MelneniaBS5950ReportGenerator
         ' Version v4donly with a ground floor takes precedence over the 30-minute shortcut.
         If m_rd.curProject.version = curVersion_index.v4donly And m_rd.floorType = ReportCommonData.floor_type.ftGround Then
             outputBase.C1_FillTableCell(table, jj, 0, "Not required for ground floors.", outputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
+            Doc.RenderBlock(table)
         ElseIf m_rd.PRISAVIA.fire_prd = 30 Then
             outputBase.C1_FillTableCell(table, jj, 0, "No fire check required.  All slabs have at least 30 minutes fire resistance", outputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
+            Doc.RenderBlock(table)
         Else
             Dim FIL1 As Single
             Dim FIL2 As Single
@@ -108,6 +110,7 @@ Partial Public Class MelneniaBS5950ReportGenerator
                             outputBase.C1_FillTableCell(table, jj, 0, "2) Clear span + slab depth / 2", outputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
                             jj = jj + 1
                             outputBase.C1_FillTableCell(table, jj, 1, "= " & Format(clearSpan, "#0.00 ") + " + " & Format(m_rd.PRISAVIA.slab_h / 2.0!, "#0") & " / 1000", outputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
+                            jj = jj + 1
                             ' Half the slab depth converted to m. E.g. 4.20 + 140 / 2000 = 4.27 m.
                             outputBase.C1_FillTableCell(table, jj, 1, "= " & Format(clearSpan + m_rd.PRISAVIA.slab_h / 2000.0!, "#.00 m"), outputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
                         End If
@@ -157,6 +160,7 @@ Partial Public Class MelneniaBS5950ReportGenerator
                 If m_rd.PRISAVIA.NUMALL = 0 And m_rd.PRISAVIA.NUMALR = 0 Then
                     ' Uniform load wL²/8. E.g. 0.125 * (4.00 + 6.00) * 4.40² = 24.20 kNm/m.
                     outputBase.C1_FillTableCell(table, jj, 1, "= 0.125 * ( " & Format(SLW, "#0.00") + " + " & Format(FIL1 + FIL2, "#0.00") + " ) * " & Format(m_rd.PRISAVIA.fire_Leff, "#0.00") + "^2", outputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
+                    jj = jj + 1
                     outputBase.C1_FillTableCell(table, jj, 1, "= " & Format(m_rd.PRISAVIA.fire_Ma, "#0.00 kNm/m"), outputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
                 Else
                     ' Line loads make the load non-uniform, so only the stored maximum moment and
@@ -234,6 +238,7 @@ Partial Public Class MelneniaBS5950ReportGenerator
                     outputBase.C1_FillTableCell(table, 1, 0, "not affect the method of construction.", outputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
                 End If
                 If m_rd.PRISAVIA.NUMALL <> 0 Or m_rd.PRISAVIA.NUMALR <> 0 Then
+                    Doc.RenderBlock(table)
                     table = outputBase.C1_FillTable(Doc, "Concentrated Loading :", outputBase.Font_Caption2, 10, {"40%", "50%", "10%"})
                     outputBase.C1_FillTableCell(table, 0, 0, "Force in steel deck ", outputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
                     outputBase.C1_FillTableCell(table, 0, 1, "= " & Format(m_rd.PRISAVIA.out_Fire_Force, "#0.00 kN/m"), outputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
