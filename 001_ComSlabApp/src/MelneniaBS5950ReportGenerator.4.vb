@@ -148,10 +148,12 @@ Partial Public Class MelneniaBS5950ReportGenerator
                 End If
             Else ''prop
                 C1_FillTableCell(Tb, cnt, 0, "Clear span ")
-                C1_FillTableCell(Tb, 1, 1, "= " & Format(m_rd.PRISAVIA.span, "#.00 m") & " / (" & m_rd.PRISAVIA.deck_Prop & " + 1) - " & Format(m_rd.PRISAVIA.propWidth / 2 / 1000, "0.00"))
+                C1_FillTableCell(Tb, cnt, 1, "= " & Format(m_rd.PRISAVIA.span, "#.00 m") & " / (" & m_rd.PRISAVIA.deck_Prop & " + 1) - " & Format(m_rd.PRISAVIA.propWidth / 2 / 1000, "0.00"))
+                cnt += 1
                 ' Per-bay span less half the prop width, e.g. 6.0 / 2 - 100 / 2 / 1000 = 2.95 m.
                 Dim span As Single = m_rd.PRISAVIA.span / (m_rd.PRISAVIA.deck_Prop + 1) - m_rd.PRISAVIA.propWidth / 2 / 1000
-                C1_FillTableCell(Tb, 1, 1, "= " & Format(span, "0.00 m"))
+                C1_FillTableCell(Tb, cnt, 1, "= " & Format(span, "0.00 m"))
+                cnt += 1
 
                 C1_FillTableCell(Tb, cnt, 0, "Effective span Le, is the smaller of ")
                 cnt += 1
