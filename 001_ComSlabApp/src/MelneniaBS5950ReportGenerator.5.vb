@@ -64,7 +64,7 @@ Partial Public Class MelneniaBS5950ReportGenerator : Inherits MelneniaBasicRepor
         Else
             If m_rd.PRISAVIA.noSpans = 2 AndAlso m_rd.PRISAVIA.iem_flag Then
                 C1_FillTableCell(rt, 0, 0, "Applied shear ", Font_Regular, AlignHorzEnum.Left, 1, 1)
-                C1_FillTableCell(rt, 2, 1, "= " & Format(m_rd.PRISAVIA.Va1, "#0.00 kNm/m"), Font_Regular, AlignHorzEnum.Left, 1, 1)
+                C1_FillTableCell(rt, 0, 1, "= " & Format(m_rd.PRISAVIA.Va1, "#0.00 kN/m"), Font_Regular, AlignHorzEnum.Left, 1, 1)
             Else
                 C1_FillTableCell(rt, 0, 0, "Applied shear ", Font_Regular, AlignHorzEnum.Left, 1, 1)
                 nospans = (m_rd.PRISAVIA.deck_Prop + 1) * m_rd.PRISAVIA.spanType   ' change nospans for single-span approach
