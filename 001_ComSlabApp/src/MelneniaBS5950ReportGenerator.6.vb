@@ -17,6 +17,7 @@ Partial Public Class MelneniaBS5950ReportGenerator
     Dim rgSubTable As C1.C1PrintDocument.RenderTable
     Dim MrP As Single
     Dim MrN As Single
+    Dim sr As Integer
 
     rgSubTable = New C1.C1PrintDocument.RenderTable(Doc)
 
@@ -56,6 +57,7 @@ Partial Public Class MelneniaBS5950ReportGenerator
       ' printed.
       If m_rd.PRISAVIA.noSpans = 2 And m_rd.PRISAVIA.iem_flag Then
       Else
+        sr = 1
         ' This is the moment at distance x from the support: left reaction * x - w * x^2 / 2.
         Call C1_FillTableCell(rgSubTable, 1, 1, "= " & Format(m_rd.PRISAVIA.cs_RLP, "#0.00") & " * " & Format(m_rd.PRISAVIA.cs_xmP, "#0.00") & " - " &
                             Format(m_rd.PRISAVIA.cs_udlT, "#0.00") & " * " & Format(m_rd.PRISAVIA.cs_xmP, "#0.00") & "^2 / 2", Font_Regular, , 2)
@@ -91,17 +93,17 @@ Partial Public Class MelneniaBS5950ReportGenerator
       End If
     End If
 
-    Call C1_FillTableCell(rgSubTable, 1, 1, "= " & Format(m_rd.PRISAVIA.cs_Map, "#0.00 kNm/m"), Font_Regular)
-    Call C1_FillTableCell(rgSubTable, 2, 0, "Moment resistance, Mc ", Font_Regular)
-    Call C1_FillTableCell(rgSubTable, 2, 1, "= " & Format(MrP, "#0.00 kNm/m"), Font_Regular)
-    Call C1_FillTableCell(rgSubTable, 3, 0, "UNITY FACTOR ", Font_Regular)
+    Call C1_FillTableCell(rgSubTable, 1 + sr, 1, "= " & Format(m_rd.PRISAVIA.cs_Map, "#0.00 kNm/m"), Font_Regular)
+    Call C1_FillTableCell(rgSubTable, 2 + sr, 0, "Moment resistance, Mc ", Font_Regular)
+    Call C1_FillTableCell(rgSubTable, 2 + sr, 1, "= " & Format(MrP, "#0.00 kNm/m"), Font_Regular)
+    Call C1_FillTableCell(rgSubTable, 3 + sr, 0, "UNITY FACTOR ", Font_Regular)
     ' A factor of exactly 1.00 passes; only values above 1 fail.
     If m_rd.PRISAVIA.ufs_aaP > 1 Then
-      Call C1_FillTableCell(rgSubTable, 3, 1, "= " & Format(m_rd.PRISAVIA.ufs_aaP, "#0.00"), Font_Regular)
-      Call C1_FillTableCell(rgSubTable, 3, 2, "FAIL", Font_Regular, Color.Red, AlignHorzEnum.Center)
+      Call C1_FillTableCell(rgSubTable, 3 + sr, 1, "= " & Format(m_rd.PRISAVIA.ufs_aaP, "#0.00"), Font_Regular)
+      Call C1_FillTableCell(rgSubTable, 3 + sr, 2, "FAIL", Font_Regular, Color.Red, AlignHorzEnum.Center)
     Else
-      Call C1_FillTableCell(rgSubTable, 3, 1, "= " & Format(m_rd.PRISAVIA.ufs_aaP, "#0.00"), Font_Regular)
-      Call C1_FillTableCell(rgSubTable, 3, 2, "PASS ", Font_Regular, Color.Blue, AlignHorzEnum.Center)
+      Call C1_FillTableCell(rgSubTable, 3 + sr, 1, "= " & Format(m_rd.PRISAVIA.ufs_aaP, "#0.00"), Font_Regular)
+      Call C1_FillTableCell(rgSubTable, 3 + sr, 2, "PASS ", Font_Regular, Color.Blue, AlignHorzEnum.Center)
     End If
 
     Doc.RenderBlock(rgSubTable)
@@ -142,7 +144,7 @@ Partial Public Class MelneniaBS5950ReportGenerator
 
         Call C1_FillTableCell(rgSubTable, 0, 1, "= [" & Format(m_rd.PRISAVIA.cs_udlT, "#0.00") & " * " & Format(LG, "#0.00") & "^3 + " & Format(lloadd, "#0.00") & " * " & Format(LS, "#0.00") _
          & "^3] / 8 / (" & Format(LG, "#0.00") & " + " & Format(LS, "#0.00") & ")", Font_Regular)
-        Call C1_FillTableCell(rgSubTable, 0, 1, "= " & Format(m_rd.PRISAVIA.cs_Man, "#0.00 kNm/m"), Font_Regular)
+        Call C1_FillTableCell(rgSubTable, 1, 1, "= " & Format(m_rd.PRISAVIA.cs_Man, "#0.00 kNm/m"), Font_Regular)
       Else
         ' For nospans = 2, no formula is printed, only the result.
         If nospans = 2 Then
@@ -158,18 +160,18 @@ Partial Public Class MelneniaBS5950ReportGenerator
         End If
 
 
-        Call C1_FillTableCell(rgSubTable, 0, 1, "= " & Format(m_rd.PRISAVIA.cs_ManW, "#0.00 kNm/m"), Font_Regular)
+        Call C1_FillTableCell(rgSubTable, 1, 1, "= " & Format(m_rd.PRISAVIA.cs_ManW, "#0.00 kNm/m"), Font_Regular)
       End If
 
-      Call C1_FillTableCell(rgSubTable, 1, 0, "Moment resistance, Mc ", Font_Regular)
-      Call C1_FillTableCell(rgSubTable, 1, 1, "= " & Format(MrN, "#0.00 kNm/m"), Font_Regular)
-      Call C1_FillTableCell(rgSubTable, 2, 0, "UNITY FACTOR ", Font_Regular)
+      Call C1_FillTableCell(rgSubTable, 2, 0, "Moment resistance, Mc ", Font_Regular)
+      Call C1_FillTableCell(rgSubTable, 2, 1, "= " & Format(MrN, "#0.00 kNm/m"), Font_Regular)
+      Call C1_FillTableCell(rgSubTable, 3, 0, "UNITY FACTOR ", Font_Regular)
       If m_rd.PRISAVIA.ufs_aaN > 1 Then
-        Call C1_FillTableCell(rgSubTable, 2, 1, "= " & Format(m_rd.PRISAVIA.ufs_aaN, "#0.00"), Font_Regular)
-        Call C1_FillTableCell(rgSubTable, 2, 2, "FAIL", Font_Regular, Color.Red, AlignHorzEnum.Center)
+        Call C1_FillTableCell(rgSubTable, 3, 1, "= " & Format(m_rd.PRISAVIA.ufs_aaN, "#0.00"), Font_Regular)
+        Call C1_FillTableCell(rgSubTable, 3, 2, "FAIL", Font_Regular, Color.Red, AlignHorzEnum.Center)
       Else
-        Call C1_FillTableCell(rgSubTable, 2, 1, "= " & Format(m_rd.PRISAVIA.ufs_aaN, "#0.00"), Font_Regular)
-        Call C1_FillTableCell(rgSubTable, 2, 2, "PASS", Font_Regular, Color.Blue, AlignHorzEnum.Center)
+        Call C1_FillTableCell(rgSubTable, 3, 1, "= " & Format(m_rd.PRISAVIA.ufs_aaN, "#0.00"), Font_Regular)
+        Call C1_FillTableCell(rgSubTable, 3, 2, "PASS", Font_Regular, Color.Blue, AlignHorzEnum.Center)
       End If
 
       Doc.RenderBlock(rgSubTable)
@@ -260,7 +262,7 @@ Partial Public Class MelneniaBS5950ReportGenerator
         If nospans = 2 Then
           Call C1_FillTableCell(rgSubTable, pr, 1, "= [" & Format(va3, "#0.00") & "/" & Format(m_rd.PRISAVIA.cs_Vr, "#0.00") & "]^2  + [" & Format(m_rd.PRISAVIA.cs_ManW, "#0.00") & "/" & Format(MrN, "#0.00") & "]^2", Font_Regular)
         Else
-          Call C1_FillTableCell(rgSubTable, pr, 1, "= [" & Format(va1, "#0.00") & "/" & Format(m_rd.PRISAVIA.cs_Vr, "#0.00") & "]^2  + [" & Format(m_rd.PRISAVIA.cs_Man, "#0.00") & "/" & Format(MrN, "#0.00") & "]^2", Font_Regular)
+          Call C1_FillTableCell(rgSubTable, pr, 1, "= [" & Format(va1, "#0.00") & "/" & Format(m_rd.PRISAVIA.cs_Vr, "#0.00") & "]^2  + [" & Format(m_rd.PRISAVIA.cs_ManW, "#0.00") & "/" & Format(MrN, "#0.00") & "]^2", Font_Regular)
         End If
       End If
 
@@ -310,9 +312,9 @@ Partial Public Class MelneniaBS5950ReportGenerator
       Call C1_FillTableCell(rgSubTable, 4, 1, "= " & Format(m_rd.PRISAVIA.cs_ManW, "#0.00 kNm/m"), Font_Regular)
 
       Call C1_FillTableCell(rgSubTable, 5, 0, "Moment resistance, Mc ", Font_Regular)
-      Call C1_FillTableCell(rgSubTable, 5, 1, "= " & Format(m_rd.PRISAVIA.cs_MrN, "#0.00 kNm/m"), Font_Regular)
+      Call C1_FillTableCell(rgSubTable, 5, 1, "= " & Format(MrN, "#0.00 kNm/m"), Font_Regular)
       Call C1_FillTableCell(rgSubTable, 6, 0, "UNITY FACTOR ", Font_Regular)
-      Call C1_FillTableCell(rgSubTable, 6, 1, "= [" & Format(m_rd.PRISAVIA.cs_VaW, "#0.00") & "/" & Format(m_rd.PRISAVIA.cs_Pw, "#0.00") & " + " & Format(m_rd.PRISAVIA.cs_ManW, "#0.00") & "/" & Format(m_rd.PRISAVIA.cs_MrN, "#0.00") & "]", Font_Regular)
+      Call C1_FillTableCell(rgSubTable, 6, 1, "= [" & Format(m_rd.PRISAVIA.cs_VaW, "#0.00") & "/" & Format(m_rd.PRISAVIA.cs_Pw, "#0.00") & " + " & Format(m_rd.PRISAVIA.cs_ManW, "#0.00") & "/" & Format(MrN, "#0.00") & "]", Font_Regular)
       If ufs_v1 > 1.25 Then
         Call C1_FillTableCell(rgSubTable, 7, 1, "= " & Format(ufs_v1, "#0.00") & " > 1.25", Font_Regular)
         Call C1_FillTableCell(rgSubTable, 7, 2, "FAIL", Font_Regular, Color.Red, AlignHorzEnum.Center)
