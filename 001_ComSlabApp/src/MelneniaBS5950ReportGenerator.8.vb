@@ -94,11 +94,11 @@ Partial Public Class MelneniaBS5950ReportGenerator
             Dim PercMesh As Single = 0.5 * mpc
 
             C1_FillTableCell(fillc, ii, 0, "Percentage of bar reinforcement ", Font_Regular)
-            C1_FillTableCell(fillc, ii, 1, "= " & Format(actPerc, "#0.00 %"), Font_Regular)
+            C1_FillTableCell(fillc, ii, 1, "= " & Format(actPerc, "#0.00 \%"), Font_Regular)
 
             ii = ii + 1
             C1_FillTableCell(fillc, ii, 0, "Recommended minimum reinforcement over supports", Font_Regular)
-            C1_FillTableCell(fillc, ii, 1, "= " & Format(PercMesh, "#0.00 %"), Font_Regular)
+            C1_FillTableCell(fillc, ii, 1, "= " & Format(PercMesh, "#0.00 \%"), Font_Regular)
             ii = ii + 1
             If actPerc > PercMesh Then
                 C1_FillTableCell(fillc, ii, 0, "Note: It is recommended that the reinforcement over the supports is increased to control cracking", Font_Regular, , 3)
