@@ -536,8 +536,8 @@ Public Class MelneniaEurocodesReportGenerator
         End If
 
 
-        rw = rw + 1
         If (m_rd.PRISAVIA.slab_reinfType = REINFORCEMENT_TYPE.RT_MESH) Then
+            rw = rw + 1
             OutputBase.C1_FillTableCell(ctable, rw, 0, "Mesh reinforcement : ", OutputBase.Font_Bold, AlignHorzEnum.Near, 1, 1)
             rw = rw + 1
             OutputBase.C1_FillTableCell(ctable, rw, 0, "Mesh ", OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
@@ -965,7 +965,7 @@ Public Class MelneniaEurocodesReportGenerator
                 OutputBase.C1_FillTableCell(ctable, rw, 6, LoadingType, OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
             Next
         Else
-            OutputBase.C1_FillTableCell(ctable, rw, 0, "None", OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
+            OutputBase.C1_FillTableCell(ctable, 0, 0, "None", OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
         End If
 
         Doc.RenderBlock(ctable) 'ctable
@@ -1601,9 +1601,9 @@ Public Class MelneniaEurocodesReportGenerator
 
         Doc.RenderBlock(ctable) 'ctable
 
-        ' The ponding table is added only when the self-weight deflection is strictly above the
+        ' The ponding table is added whenever the self-weight deflection is at or above the
         ' non-ponding limit.
-        If (m_rd.PRISAVIA.cs_def1 > m_rd.PRISAVIA.lLoad_cdLnPcrit) Then
+        If (m_rd.PRISAVIA.cs_def1 >= m_rd.PRISAVIA.lLoad_cdLnPcrit) Then
             ctable = OutputBase.C1_FillTable(Doc, "", OutputBase.Font_Caption2, 4, New String() {"50%", "20%", "30%"})
 
             Dim txtM1 As String
@@ -2007,11 +2007,11 @@ Public Class MelneniaEurocodesReportGenerator
         OutputBase.C1_FillTableCell(ctable, 0, 0, "Imposed load deflection ", OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
         OutputBase.C1_FillTableCell(ctable, 0, 1, Format(m_rd.PRISAVIA.ns_def, "#0.00 mm"), OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
         OutputBase.C1_FillTableCell(ctable, 1, 0, "Allowable deflection (20 mm max) ", OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
-        ' The allowable imposed-load deflection is the least of 20 mm, lLoad_idL and the span in
-        ' mm. Only a strictly smaller deflection is SATISFACTORY.
-        OutputBase.C1_FillTableCell(ctable, 1, 1, Format(Math.Min(20, Math.Min(m_rd.PRISAVIA.lLoad_idL, 1000 * m_rd.PRISAVIA.slab_Leff)), "#0.00 mm"), OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
+        ' The allowable imposed-load deflection is the lesser of 20 mm and the span in mm divided
+        ' by lLoad_idL. Only a strictly smaller deflection is SATISFACTORY.
+        OutputBase.C1_FillTableCell(ctable, 1, 1, Format(Math.Min(20, 1000 * m_rd.PRISAVIA.slab_Leff / m_rd.PRISAVIA.lLoad_idL), "#0.00 mm"), OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
 
-        If (m_rd.PRISAVIA.ns_def < Math.Min(20, Math.Min(m_rd.PRISAVIA.lLoad_idL, 1000 * m_rd.PRISAVIA.slab_Leff))) Then
+        If (m_rd.PRISAVIA.ns_def < Math.Min(20, 1000 * m_rd.PRISAVIA.slab_Leff / m_rd.PRISAVIA.lLoad_idL)) Then
             OutputBase.C1_FillTableCell(ctable, 1, 2, "SATISFACTORY", OutputBase.Font_Regular, Color.Blue, AlignHorzEnum.Far, 2, 1)
         Else
             OutputBase.C1_FillTableCell(ctable, 1, 2, "UNSATISFACTORY", OutputBase.Font_Regular, Color.Red, AlignHorzEnum.Far, 2, 1)

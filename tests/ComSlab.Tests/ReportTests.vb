@@ -44,6 +44,18 @@ Public Class ReportTests
                               End Sub)
     End Sub
 
+    ' The Eurocode imposed-load deflection limit is the span over the limit ratio, at most 20 mm.
+    <Fact>
+    Public Sub TheFullReportLimitsImposedLoadDeflectionBySpan()
+        Ui.WithMainWindow("Eurocode", Sub(main)
+                   Ui.Answering(Sub() Ui.Click(main, "Analyse"))
+                   Dim engine = PRISAVIAManager.PrisaviaProject
+                   Dim limit = Math.Min(20, 1000 * engine.slab_Leff / engine.lLoad_idL)
+                   Assert.True(limit < 20)
+                   Assert.Contains("Allowable deflection (20 mm max) " & vbTab & limit.ToString("0.00") & " mm", Preview(main, "FullPreview"))
+                              End Sub)
+    End Sub
+
     <Fact>
     Public Sub AReportAfterAChangedInputShowsTheNewAnalysis()
         Ui.WithMainWindow("Eurocode", Sub(main)
