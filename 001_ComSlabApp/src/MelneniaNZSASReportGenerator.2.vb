@@ -110,8 +110,8 @@ Partial Public Class MelneniaNZSASReportGenerator
 
         End If
 
-        row = row + 1
         If m_rd.PRISAVIA.slab_reinfType = 1 Then
+            row = row + 1
             Call C1_FillTableCell(tbl, row, 0, "Mesh reinforcement : ", Font_Bold, 0, 1, 1)
             row = row + 1
             Call C1_FillTableCell(tbl, row, 0, "Mesh ", Font_Regular, 0, 1, 1)
