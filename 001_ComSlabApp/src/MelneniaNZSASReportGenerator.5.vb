@@ -133,7 +133,7 @@ Partial Public Class MelneniaNZSASReportGenerator
             End If
         Else
             C1_FillTableCell(T, 3, 0, "Design unity factor ", Font_Regular, , 1, 1)
-            C1_FillTableCell(T, 3, 1, Format(Math.Max(m_rd.PRISAVIA.ufs_ee1, m_rd.PRISAVIA.ufs_ee2), "#0.00"), Font_Regular, , 4, 1)
+            C1_FillTableCell(T, 3, 1, Format(Math.Max(m_rd.PRISAVIA.ufs_ee1, m_rd.PRISAVIA.ufs_ee2), "#0.00"), Font_Regular, , 1, 1)
 
             If Math.Max(m_rd.PRISAVIA.ufs_ee1, m_rd.PRISAVIA.ufs_ee2) > 1 Then
                 C1_FillTableCell(T, 3, 3, "FAIL ", Font_Regular, Color.Red, 1, 1, 1)
@@ -295,8 +295,8 @@ Partial Public Class MelneniaNZSASReportGenerator
 
         Doc.RenderBlock(T)
 
-        ' The ponding table follows only when cs_def1 is strictly greater than lLoad_cdLnPcrit.
-        If m_rd.PRISAVIA.cs_def1 > m_rd.PRISAVIA.lLoad_cdLnPcrit Then
+        ' The ponding table follows whenever the verdict above is CONSIDER PONDING.
+        If m_rd.PRISAVIA.cs_def1 >= m_rd.PRISAVIA.lLoad_cdLnPcrit Then
             T = C1_FillTable(Doc, "", Font_Caption2, 4, {"50%", "20%", "30%"})
 
             C1_FillTableCell(T, 0, 0, "Allowable deflection including ponding is the lesser of", Font_Regular, , 2, 1)
