@@ -193,7 +193,12 @@ Public Class ResultsGraphs : Inherits UserControl
 
         ' Removes the previous editor before the new one is docked; otherwise repeated calls would
         ' stack editors.
+        Dim oldControls(Me.Controls.Count - 1) As Control
+        Me.Controls.CopyTo(oldControls, 0)
         Me.Controls.Clear()
+        For Each oldControl As Control In oldControls
+            oldControl.Dispose()
+        Next
         Me.Controls.Add(editor)
         editor.Dock = DockStyle.Fill
 
