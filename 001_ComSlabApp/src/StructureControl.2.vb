@@ -228,7 +228,7 @@ Partial Public Class StructureControl
         End If
         barDiaCbx.DisplayMember = "DisplayValue"
         barDiaCbx.ValueMember = "Value"
-        If sheetingProfileCbx.Value = "MelneNia 225" AndAlso ProjectManager.Project.Job_Props.curProject_iCode = "Eurocode" Then
+        If structureData.Sheeting.Deck_Name = "MelneNia 225" AndAlso ProjectManager.Project.Job_Props.curProject_iCode = "Eurocode" Then
             Me.spanTypeCbx.Enabled = False
         Else
             Me.spanTypeCbx.Enabled = True
