@@ -292,18 +292,20 @@ Public Class Mesh_Fiber_Data
             Return m_Mesh_type
         End Get
         Set(ByVal Value As String)
-            ' The comparison uses the raw value, so a display string that trims down to the stored
-            ' name still marks the project changed and notifies.
-            If m_Mesh_type <> Value Then
-                ' Trims display text to the stored name. "ABC/DEF" keeps "ABC", and "ABC123 (x)"
-                ' keeps "ABC123", also dropping the character before "(". Nothing is stored as is.
-                If Value IsNot Nothing AndAlso Value.IndexOf("/") = 3 Then
-                    m_Mesh_type = Value.Substring(0, 3)
-                ElseIf Value IsNot Nothing AndAlso Value.IndexOf("(") > 3 Then
-                    m_Mesh_type = Value.Substring(0, Value.IndexOf("(") - 1)
-                Else
-                    m_Mesh_type = Value
-                End If
+            ' The comparison uses the trimmed value, so a display string that trims down to the
+            ' stored name does not mark the project changed or notify.
+            Dim trimmed As String
+            ' Trims display text to the stored name. "ABC/DEF" keeps "ABC", and "ABC123 (x)"
+            ' keeps "ABC123", also dropping the character before "(". Nothing is stored as is.
+            If Value IsNot Nothing AndAlso Value.IndexOf("/") = 3 Then
+                trimmed = Value.Substring(0, 3)
+            ElseIf Value IsNot Nothing AndAlso Value.IndexOf("(") > 3 Then
+                trimmed = Value.Substring(0, Value.IndexOf("(") - 1)
+            Else
+                trimmed = Value
+            End If
+            If m_Mesh_type <> trimmed Then
+                m_Mesh_type = trimmed
                 ProjectManager.ProjectChanged = True
                 NotifyProperty("Mesh_type")
             End If
