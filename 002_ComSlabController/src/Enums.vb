@@ -45,8 +45,8 @@ Public Module Enums
 
     ''' <summary>The engine's slab_reinfType numbering.</summary>
     Public Enum ComdeckCover__SlabReinFType
-        SLAB_REINF_MESH = 0
-        SLAB_REINF_FIBRE = 1
+        SLAB_REINF_MESH = 1
+        SLAB_REINF_FIBRE = 0
     End Enum
 
     ''' <summary>The engine's slab_type.</summary>

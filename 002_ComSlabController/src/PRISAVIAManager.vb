@@ -106,12 +106,13 @@ Public Module PRISAVIAManager
                 'PRISAVIA DLL returns modular ratio, however Modular Ratio is modifiable value field in the combeck structure, 
                 'therefore value of 'Slab_alpha' is returned by the PRISAVIA DLL
 
+                Dim wasChanged As Boolean = ProjectManager.ProjectChanged
                 If Not ProjectManager.UpdateSlabAlpha Is Nothing Then
                     ' This runs before the Error_Code check, so the returned slab_alpha
                     ' reaches the project even when the analysis then reports an error.
                     ProjectManager.UpdateSlabAlpha(PrisaviaProject.slab_alpha)
                 End If
-                ProjectManager.ProjectChanged = False 'The project won't be set to changed when the Slab_alpha field gets auto filled
+                ProjectManager.ProjectChanged = wasChanged 'The project won't be set to changed when the Slab_alpha field gets auto filled
 
             End If
 
@@ -445,10 +446,10 @@ Public Module PRISAVIAManager
         LogManager.WriteToLog(" mesh_cover", PrisaviaProject.mesh_cover)
         PrisaviaProject.mesh_layer = ProjectManager.Project.ComdeckStructure.MeshOrFiber.Mesh_layer
         LogManager.WriteToLog(" mesh_layer", PrisaviaProject.mesh_layer)
-        ' For mesh reinforcement the engine always gets "A142", whatever Mesh_type holds;
-        ' Mesh_type is sent only for other reinforcement types. IIf evaluates both branches
+        ' For mesh reinforcement the engine gets Mesh_type; other reinforcement types send
+        ' "A142". IIf evaluates both branches
         ' either way.
-        PrisaviaProject.mesh_type = IIf(ProjectManager.Project.ComdeckStructure.MeshOrFiber.Slab_ReinFType = ComdeckCover__SlabReinFType.SLAB_REINF_MESH, "A142", ProjectManager.Project.ComdeckStructure.MeshOrFiber.Mesh_type)
+        PrisaviaProject.mesh_type = IIf(ProjectManager.Project.ComdeckStructure.MeshOrFiber.Slab_ReinFType = ComdeckCover__SlabReinFType.SLAB_REINF_MESH, ProjectManager.Project.ComdeckStructure.MeshOrFiber.Mesh_type, "A142")
         LogManager.WriteToLog(" mesh_type", PrisaviaProject.mesh_type)
         PrisaviaProject.fibre_dosage = ProjectManager.Project.ComdeckStructure.MeshOrFiber.Fiber_novomesh
         PrisaviaProject.mesh_py = ProjectManager.Project.ComdeckStructure.MeshOrFiber.Mesh_py

@@ -32,12 +32,15 @@ Public Class AnalyseTests
                                      Assert.NotNull(.m_overAllPassPic.Image)
                                  End With
 
-                                 ' Typing a span clears the results; analysing again gives a larger maximum.
+                                 ' Typing a span clears the results; analysing again gives a larger maximum,
+                                 ' and a modular ratio filled in by the analysis leaves the typed span unsaved.
                                  main.m_StructureControl.spanLength1Txt.Value = "4.2"
                                  Assert.Equal({"", "", "", "", ""}, StageTexts(main))
                                  Assert.False(main.m_MainUltraTab.Tabs(3).Enabled)
+                                 main.m_StructureControl.autoModularRatioChk.Checked = True
                                  Ui.Answering(Sub() Ui.Click(main, "analyse_sToolBtn"))
                                  Assert.True(Double.Parse(StageTexts(main)(4)) > f(4), StageTexts(main)(4) & " <= " & f(4))
+                                 Assert.True(ProjectManager.ProjectChanged)
                              End Sub)
     End Sub
 
