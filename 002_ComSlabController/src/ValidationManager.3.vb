@@ -142,9 +142,7 @@ Partial Public Module ValidationManager
         End If
 
         'ILoad-rho
-        If ProjectManager.Project.Loading.UDL.Slab_RhoS <= 0 Or ProjectManager.Project.Loading.UDL.Slab_RhoS > 9999 Then
-            ' The outer test also rejects 0, so density must be strictly positive. This
-            ' differs from the other UDL values, where 0 is accepted.
+        If ProjectManager.Project.Loading.UDL.Slab_RhoS < 0 Or ProjectManager.Project.Loading.UDL.Slab_RhoS > 9999 Then
             Dim errorMessage As New ErrorMessage
             If loading.UDL.Slab_RhoS < 0 Then
                 errorMessage.Description = "Screed density load should not be less than 0."
