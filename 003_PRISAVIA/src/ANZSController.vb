@@ -368,7 +368,10 @@ Module ANZSController
             AnOptions.isPondingApplied = isPondingRequired
 
             ' An error from the force analysis skips every resistance check below.
-            If lError_Code <> 0 Then Exit Sub
+            If lError_Code <> 0 Then
+                If design2_request Then modGLB.SpanType = original_spanType
+                Exit Sub
+            End If
 
             ' Calculate the strengths
             Call calcResistances()
@@ -1757,12 +1760,12 @@ Module ANZSController
             ufs(4) = pd
 
             Array.Sort(ufs)
-            ' After the ascending sort of the seven pd values, index 4 is the third largest. The
+            ' After the ascending sort of the seven pd values, the last index is the largest. The
             ' envelope call below takes the arrangements in the order 1, 2, 6, 3, 4, 5. Its slot 3
             ' is the run with Qk1d on all spans, and slots 4 to 6 are steps 3 to 5. The run with
             ' Qk1d on the first span only (Map7 and the rest) adds only its pd to ufs; its forces
             ' are not enveloped.
-            pd_max = ufs(4)
+            pd_max = ufs(ufs.Length - 1)
 
             'envelope of the forces of all load arrangements
             Call IEM_evaluate_envelope_forces(Map1, Man1, ManW1, Va1, VaM1, VaW1, Ra1, xmP1, RaW1, VaMW1, ManSLS1, VaSLS1 _
@@ -1805,8 +1808,13 @@ Module ANZSController
                 span2loadULS = Gk1a_sup
                 patchloadULS = gamma_Q * Qk1a
 
-                patchloadstart = SPAN_1 * 0.5 - 1.5
-                patchloadend = SPAN_1 * 0.5 + 1.5
+                If SPAN_1 > 3 Then
+                    patchloadstart = SPAN_1 * 0.5 - 1.5
+                    patchloadend = SPAN_1 * 0.5 + 1.5
+                Else
+                    patchloadstart = 0
+                    patchloadend = SPAN_1
+                End If
                 Call IEM.main(0, SPAN_1, SPAN_2 _
                                          , 0, span1loadULS, span2loadULS _
                                          , patchloadULS, patchloadstart, patchloadend _
