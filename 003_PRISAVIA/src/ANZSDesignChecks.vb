@@ -276,7 +276,7 @@ Module ANZSDesignChecks
             Dim th_w_c_a As Double = (Deck.wtr + (Deck.st - Deck.wtr - Deck.wcr) / 2) / 1000
             Dim D_bw As Single = Deck.st - Deck.wcr
             If D_bw < Deck.wtr Then
-                th_w_c_a = D_bw
+                th_w_c_a = D_bw / 1000
             End If
 
             Dim m As Double = Deck.t / 1000
@@ -646,6 +646,7 @@ Module ANZSDesignChecks
                 FailLoad = lLoad.ALRc(j)
                 LoadType = 2
                 PunchVmax = lLoad.ALR(j, 7)
+                W_total = lLoad.ALR(j, 7)
                 PunchVdes = lLoad.ALR(j, 6)
                 UF = ufs.pp
 
@@ -752,6 +753,7 @@ Module ANZSDesignChecks
                 FailLoad = lLoad.ALLc(j)
                 LoadType = 1
                 PunchVmax = lLoad.all(j, 7)
+                W_total = lLoad.all(j, 7)
                 PunchVdes = lLoad.all(j, 6)
                 UF = ufs.pp
 
