@@ -104,6 +104,9 @@ Dim savedSpanTyp As Integer = 0
         End If
         ' Stop before the design checks if the analysis set an error code.
         If lError_Code <> 0 Then
+            If simplySupportedCheck Then
+                SpanType = spanTyp
+            End If
             Return
         End If
         If savedSpanTyp = 2 Then
