@@ -1165,6 +1165,9 @@ Punch_side_nosiding:
                     CS.ManW = (1 - ILEFAC / 100) * CS.Man
                     CS.VaW = CS.Va - (ILEFAC) / 100 * CS.Man / dp * 2
                     CS.pdist = ILEFAC
+                Else
+                    CS.ManW = CS.Man
+                    CS.VaW = CS.Va
                 End If
             Else
                 CS.ManW = CS.Man
