@@ -289,17 +289,17 @@ Module BSFire
             mesh_bar_dia = 8
         ElseIf mesh_area = 393 Then
             mesh_bar_dia = 10
-        ElseIf mesh_area = 83.8 Then
+        ElseIf mesh_area = 83.8F Then
             mesh_bar_dia = 4
-        ElseIf mesh_area = 147.2 Then
+        ElseIf mesh_area = 147.2F Then
             mesh_bar_dia = 5.3
-        ElseIf mesh_area = 185.6 Then
+        ElseIf mesh_area = 185.6F Then
             mesh_bar_dia = 6
-        ElseIf mesh_area = 207.9 Then
+        ElseIf mesh_area = 207.9F Then
             mesh_bar_dia = 6.3
-        ElseIf mesh_area = 264.1 Then
+        ElseIf mesh_area = 264.1F Then
             mesh_bar_dia = 7.1
-        ElseIf mesh_area = 294.7 Then
+        ElseIf mesh_area = 294.7F Then
             mesh_bar_dia = 7.5
         End If
         If mesh_bar_dia <> 0 Then
@@ -313,22 +313,22 @@ Module BSFire
                 D_mesh = cover + 12
             ElseIf mesh_area = 786 Then
                 D_mesh = cover + 15
-            ElseIf mesh_area = 167.6 Then
+            ElseIf mesh_area = 167.6F Then
                 D_mesh = cover + 6
-            ElseIf mesh_area = 294.4 Then
+            ElseIf mesh_area = 294.4F Then
                 D_mesh = cover + 7.95
-            ElseIf mesh_area = 371.2 Then
+            ElseIf mesh_area = 371.2F Then
                 D_mesh = cover + 9
-            ElseIf mesh_area = 415.8 Then
+            ElseIf mesh_area = 415.8F Then
                 D_mesh = cover + 9.45
-            ElseIf mesh_area = 528.2 Then
+            ElseIf mesh_area = 528.2F Then
                 D_mesh = cover + 10.65
-            ElseIf mesh_area = 589.4 Then
+            ElseIf mesh_area = 589.4F Then
                 D_mesh = cover + 11.25
             End If
 
         End If
-        D_mesh = cover
+        If D_mesh = 0 Then D_mesh = cover
         'bar area
         Abar = bardia ^ 2 * 3.1415926 / 4
 
@@ -1017,8 +1017,8 @@ Module BSFire
             Else
 
                 SumPL = SLW * Fire.FibreSpan / 2
-                Fire.Ri(1) = (ReactionA + SumPL - x * P_cen) / 1000
-                Fire.Ri(3) = (ReactionB + SumPL - (1 - x) * P_cen) / 1000
+                Fire.Ri(1) = (ReactA_Tot + SumPL - x * P_cen) / 1000
+                Fire.Ri(3) = (ReactB_Tot + SumPL - (1 - x) * P_cen) / 1000
             End If
 
             Max_App_Mom = 0
@@ -1172,7 +1172,7 @@ Module BSFire
         End Select
 
         ' For conc_type 1 the rise above 20 is cut by 10%. Example: 810 becomes 731.
-        If (conc_type = 1) Then
+        If (conc_type = 1 AndAlso delt <> 0) Then
             delt = 20 + (delt - 20) * 0.9
         End If
         If delt = 0 Then Exit Sub
@@ -1276,7 +1276,7 @@ Module BSFire
         xl = Fire.FibreSpan * (segS - 0.5) / nseg
         ' Back-calculates the central reaction that produces the interpolated support moment. It
         ' overwrites the shared P_cen and xl used by the caller's loop.
-        P_cen = (Fire.Moment(segS) * 10 ^ 6 - Fire.mom(segS)) / xl * 2
+        P_cen = (Fire.Moment(segS) * 10 ^ 6 - Fire.mom(segS)) / (xl * (Fire.FibreSpan - xl) / Fire.FibreSpan)
     End Sub
 
     ''' <summary>
@@ -1446,11 +1446,11 @@ Module BSFire
 
 
         ' Slots every six segments from 1 to 49, so segment 25 appears twice. Segment 49 is
-        ' written as the far support with zeros.
+        ' written as the far support, at the span length with zero moment and deflection.
         For i = 25 To nseg Step 6
             t = t + 1
             If i = 49 Then
-                Fire.xi(t) = 0
+                Fire.xi(t) = Fire.FibreSpan / 1000
 
                 Fire.Mi(t) = 0
                 Fire.di(t) = 0
