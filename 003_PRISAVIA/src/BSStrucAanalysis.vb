@@ -202,7 +202,7 @@ Public Module BSStrucAanalysis
                 Else
                     val_before_zero = tV(i - 1)
                     For ii = 1 To 10
-                        xnew = xx + (spacing) / 10 * ii
+                        xnew = (xx - spacing) + (spacing) / 10 * ii
                         wx = Ra - wa * delta(xnew, xa, 1) - (wb - wa) / 2 / (L - xa) * delta(xnew, xa, 2)
                         wx = (wx) * 1000 / ber
                         If Math.Sign(wx) = Math.Sign(val_before_zero) Then
@@ -770,8 +770,8 @@ Public Module BSStrucAanalysis
                 csr = bm / 1000 + (1 - x(p_counter) / L) * x(p_counter)
 
                 If p_counter = 1 Or p_counter = no_of_Pts - 1 Then
-                    intg = intg + csb * (spacing_along_x) / 2
-                    intgr = intgr + csr * (spacing_along_x) / 2
+                    intg = intg + csb * (spacing_along_x)
+                    intgr = intgr + csr * (spacing_along_x)
                 Else
                     intg = intg + csb * (spacing_along_x)
                     intgr = intgr + csr * (spacing_along_x)
