@@ -200,7 +200,10 @@ Module EC3_EC4Controller
             CS.pdist = pd_max
             AnOptions.isPondingApplied = bRecalcDefExclPonding
             '---
-            If lError_Code Then Exit Sub
+            If lError_Code Then
+                If bSpanTypeChange Then SpanType = spanTypeSave
+                Exit Sub
+            End If
             Call calcResistances()
             Call ECDesignChecks.chkWebCrush(FAIL, strix)
             Call ECDesignChecks.chkBM(FAIL, fai, susb, mes, mel1, mem, vplrdwc, vrdwc, mv, melv, strix, rslt_m, rslt_v, Prop)
@@ -1268,7 +1271,11 @@ Module EC3_EC4Controller
                 s1ULS = (gamma_G * Gk1a_sup) + (gamma_Q * (Qk1b + Qk1c))
                 s2ULS = Gk1a_sup
                 pULS = (gamma_Q * Qk1a)
-                pStart = (SPAN_1 * 0.5) - 1.5 : pEnd = (SPAN_1 * 0.5) + 1.5
+                If SPAN_1 > 3 Then
+                    pStart = (SPAN_1 * 0.5) - 1.5 : pEnd = (SPAN_1 * 0.5) + 1.5
+                Else
+                    pStart = 0 : pEnd = SPAN_1
+                End If
                 Call IEM_.main(0, SPAN_1, SPAN_2, 0, s1ULS, s2ULS, pULS, pStart, pEnd, defl_sls, vset_sls, mset_sls)
                 Dim indx_rc As Integer = vset_sls.Length - 2
                 If vset_sls(indx_rc) < 0 Then RcUP = vset_sls(indx_rc) Else RcUP = 0
