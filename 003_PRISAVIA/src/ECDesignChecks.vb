@@ -304,7 +304,7 @@ Module ECDesignChecks
 
             Dim wc As Single = (Deck.st - Deck.wcr)  'calculate the web size
             If wc < Deck.wtr Then
-                be = wc
+                be = wc / 1000
             End If
 
             Dim t As Double = Deck.t / 1000
@@ -642,6 +642,7 @@ Module ECDesignChecks
                 FailLoad = lLoad.ALRc(i)
                 LoadType = 2
                 PunchVmax = lLoad.ALR(i, 7)
+                W_total = lLoad.ALR(i, 7)
                 PunchVdes = lLoad.ALR(i, 6)
                 UF = ufs.pp
                 rslt_intermediate.EC_NS_slab_Punch_shear.nu_Rdmax = lLoad.ALR(i, 9)
@@ -721,6 +722,7 @@ Module ECDesignChecks
                 FailLoad = lLoad.ALLc(i)
                 LoadType = 1
                 PunchVmax = lLoad.ALL(i, 7)
+                W_total = lLoad.ALL(i, 7)
                 PunchVdes = lLoad.ALL(i, 6)
                 UF = ufs.pp
                 rslt_intermediate.EC_NS_slab_Punch_shear.nu_Rdmax = lLoad.ALL(i, 9)
@@ -731,7 +733,6 @@ Module ECDesignChecks
         Next i
 
         Punch.ds = ds
-        ' W_total holds the last load processed, not the governing one.
         Punch.W_total = W_total
         Punch.VS = VS
         Punch.failLoad = FailLoad
