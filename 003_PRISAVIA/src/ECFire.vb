@@ -658,17 +658,17 @@ Public Module ECFire
             meshBar = 8
         ElseIf mesh_area = 393 Then
             meshBar = 10
-        ElseIf mesh_area = 83.8 Then
+        ElseIf mesh_area = 83.8F Then
             meshBar = 4
-        ElseIf mesh_area = 147.2 Then
+        ElseIf mesh_area = 147.2F Then
             meshBar = 5.3
-        ElseIf mesh_area = 185.6 Then
+        ElseIf mesh_area = 185.6F Then
             meshBar = 6
-        ElseIf mesh_area = 207.9 Then
+        ElseIf mesh_area = 207.9F Then
             meshBar = 6.3
-        ElseIf mesh_area = 264.1 Then
+        ElseIf mesh_area = 264.1F Then
             meshBar = 7.1
-        ElseIf mesh_area = 294.7 Then
+        ElseIf mesh_area = 294.7F Then
             meshBar = 7.5
 
         End If
@@ -688,17 +688,17 @@ Public Module ECFire
                 pos = cover + 12
             ElseIf mesh_area = 786 Then
                 pos = cover + 15
-            ElseIf mesh_area = 167.6 Then
+            ElseIf mesh_area = 167.6F Then
                 pos = cover + 6
-            ElseIf mesh_area = 294.4 Then
+            ElseIf mesh_area = 294.4F Then
                 pos = cover + 7.95
-            ElseIf mesh_area = 371.2 Then
+            ElseIf mesh_area = 371.2F Then
                 pos = cover + 9
-            ElseIf mesh_area = 415.8 Then
+            ElseIf mesh_area = 415.8F Then
                 pos = cover + 9.45
-            ElseIf mesh_area = 528.2 Then
+            ElseIf mesh_area = 528.2F Then
                 pos = cover + 10.65
-            ElseIf mesh_area = 589.4 Then
+            ElseIf mesh_area = 589.4F Then
                 pos = cover + 11.25
 
             End If
@@ -930,7 +930,7 @@ Public Module ECFire
         Else
 
             'Bar Tension
-            Fbar0sum = barpy * σBar0 * asp
+            If Not Bar.dia = 0 Then Fbar0sum = barpy * σBar0 * asp Else Fbar0sum = 0
             'mesh force (N/m)
             Fmesh0 = meshpy * σConcBar * mesh_area
             'from Bar NA position - to top of panel
@@ -1070,7 +1070,11 @@ Public Module ECFire
                 ' This limits the compression depth to 0.9 times xoverd_hog times the mesh depth
                 ' from the soffit.
                 If (hd > 0.9 * xoverd_hog * xi) Then Exit While 'break
-                Hi = bot + ((top - bot) / Deckht * (hd - d / 2))
+                If (hd <= Deckht) Then
+                    Hi = bot + ((top - bot) / Deckht * (hd - d / 2))
+                Else
+                    Hi = trug
+                End If
 
 
                 hc = hd
