@@ -26,7 +26,7 @@ Module PRISAVIAHelperCodelessFuncs
     End Sub
 
     Public Sub calcNSLeff(ByVal beam_span As Single, ByVal Support_width As Single, ByVal deck_type As typeofdeck_index, ByVal deck_bearing As Single, ByVal slab_h As Single, ByVal deck_yp As Single, ByRef Leff_N As Single, ByRef clear_span As Single)
-        clear_span = beam_span - SupWidth / 1000.0F
+        clear_span = beam_span - Support_width / 1000.0F
         If deck_type = typeofdeck_index.Deep_Deck Then
             Leff_N = Math.Min(beam_span, clear_span + deck_bearing / 1000.0F)
         Else
@@ -137,8 +137,8 @@ Module PRISAVIAHelperCodelessFuncs
         If Mesh.type = "SL92" Then Mesh.dia = 8.55
         If Mesh.type = "SL102" Then Mesh.dia = 9.5
 
-        If Mesh.type = "HD10" Then Mesh.dia = 10.0
-        If Mesh.type = "HD12" Then Mesh.dia = 12.0
+        If Mesh.type = "HD10" OrElse Mesh.type.StartsWith("HD10@") Then Mesh.dia = 10.0
+        If Mesh.type = "HD12" OrElse Mesh.type.StartsWith("HD12@") Then Mesh.dia = 12.0
 
         'get mesh area
         Select Case Mesh.type
