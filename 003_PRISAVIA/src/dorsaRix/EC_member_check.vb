@@ -549,7 +549,7 @@ Namespace dorsaRix
 
             ' Example: lambda_LT_dash = 1 on curve B (alpha_LT = 0.34) gives fi_LT = 1.136. Then
             ' chi_LT = 1/(1.136 + 0.539), about 0.597.
-            chi_LT = 1 / (fi_LT + Math.Sqrt(fi_LT ^ 2 - lambda_LT_dash ^ 2))
+            chi_LT = Math.Min(1, 1 / (fi_LT + Math.Sqrt(fi_LT ^ 2 - lambda_LT_dash ^ 2)))
 
             ' output to rang
             strix = strix & vbLf
@@ -600,7 +600,7 @@ Namespace dorsaRix
             ' Dividing by 1/Tan(theta) is the same as multiplying by Tan(theta). Theta here must
             ' be the same as the one used in UF below.
             reinf_ratio = niEd * hf / (1.0 / Math.Tan(theta)) / Fsd_ ' reinforcement ratio
-            Dim ni As Double = 0.6 * (1 - (Math.Sqrt(235000000 / fy) / 250000000))
+            Dim ni As Double = 0.6 * (1 - (fck / 1000000) / 250)
             UF = niEd / (ni * fcd * Math.Sin(theta) * Math.Cos(theta))
 
             ' add to print variables
