@@ -373,9 +373,10 @@ Namespace dorsaRix
                     length = CType(all_coords(i), pim_seg_nodes).coord - CType(all_coords(i - 1), pim_seg_nodes).coord
                     ' Int truncates, then the interval is divided into l equal elements slightly
                     ' longer than the target. Example: interval 1.23 with target 0.05 gives l = 24
-                    ' and elements of 0.05125. An interval shorter than the target gives l = 0 and
-                    ' no elements.
+                    ' and elements of 0.05125. An interval shorter than the target gives a single
+                    ' element.
                     Dim l As Integer = Int(length / des_segment_length)
+                    If l = 0 And length > 0 Then l = 1
                     length = length / l
                     For j As Integer = 1 To l
                         ' ordinate is the right edge of element j.
