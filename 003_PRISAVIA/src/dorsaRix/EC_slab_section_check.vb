@@ -572,7 +572,7 @@ Public Class EC_slab_section_check
             ElseIf beta_v >= 0.3 Then
                 l_a = 0.01
             Else
-                mySC.SimpleInterpolation(beta_v, {0.2}, {0.3}, l_a)
+                mySC.SimpleInterpolation(beta_v, {0.2, 0.3}, {ss, 0.01}, l_a)
             End If
         End If
 
