@@ -232,7 +232,7 @@ Public Class ANZS_slab_section_check
                 Dim k_L As Double = 0.9         'orthotropy
                 Dim phi_c As Double = 0.85         'for v shear
                 Dim rho_w As Double = Ape_bar / (bw * dp_mm)        'reinforcing ratio
-                Dim V_Rdc_rho As Double = phi_c * k_L * Math.Min((0.07 + 10 * rho_w) * Math.Sqrt(fck_eff), 0.2 * Math.Sqrt(fck_eff)) * bw * dp_mm
+                Dim V_Rdc_rho As Double = phi_c * k_L * Math.Min((0.07 + 10 * rho_w) * Math.Sqrt(fck_eff), 0.2 * Math.Sqrt(fck_eff))
                 Dim V_Rdc_minConc As Double = 0.08 * Math.Sqrt(fck_eff)
                 Dim V_Rdc_bar As Double = Math.Max(V_Rdc_rho, V_Rdc_minConc) * bw * dp_mm 'MPa - minimum shear strength from Table 4.1 of [Barclay 1999]
                 'portion with mesh
@@ -258,7 +258,7 @@ Public Class ANZS_slab_section_check
                 ' which is capped to 2.
                 Dim k_mesh As Double = Math.Min(1 + Math.Sqrt(200 / dp_mm_mesh), 2)
                 Dim rho_w_mesh As Double = bw_mesh / (bw_mesh_pc * dp_mm_mesh)        'reinforcing ratio
-                Dim V_Rdc_rho_mesh As Double = phi_c * k_L * Math.Min((0.07 + 10 * rho_w_mesh) * Math.Sqrt(fck_eff), 0.2 * Math.Sqrt(fck_eff)) * bw_mesh_pc * dp_mm_mesh
+                Dim V_Rdc_rho_mesh As Double = phi_c * k_L * Math.Min((0.07 + 10 * rho_w_mesh) * Math.Sqrt(fck_eff), 0.2 * Math.Sqrt(fck_eff))
                 Dim V_Rdc_minConc_mesh As Double = 0.08 * Math.Sqrt(fck_eff)
                 Dim V_Rdc_mesh As Double = Math.Max(V_Rdc_rho_mesh, V_Rdc_minConc_mesh) * bw_mesh_pc * dp_mm_mesh 'MPa - minimum shear strength from Table 4.1 of [Barclay 1999]
                 'summing contribution
@@ -621,8 +621,8 @@ Public Class ANZS_slab_section_check
             ElseIf beta_V >= 0.3 Then
                 l_a = 0.01
             Else 'simple linear interpolation between values in this range
-                Dim xvals() As Double = New Double() {0.2}
-                Dim yvals() As Double = New Double() {0.3}
+                Dim xvals() As Double = New Double() {0.2, 0.3}
+                Dim yvals() As Double = New Double() {ss, 0.01}
                 mycls.SimpleInterpolation(beta_V, xvals, yvals, l_a)
             End If
         End If
