@@ -125,6 +125,7 @@ Partial Public Class MainForm
         AddHandler ProjProps.ShowMessage, AddressOf m_infoControl.InitMessageLabel
         '' show the property dialog
         ProjProps.ShowDialog()
+        ProjProps.Dispose()
     End Sub
 
     ''' <summary>
@@ -135,6 +136,7 @@ Partial Public Class MainForm
         '' initiate the preferences dialog
         Dim appPrefs As New PreferencesForm
         appPrefs.ShowDialog()
+        appPrefs.Dispose()
 
     End Sub
 
