@@ -372,7 +372,7 @@ Partial Public Class StructureControl
             Dim txtBx As UltraTextEditor = CType(sender, UltraTextEditor)
             If txtBx.Text = "." Or txtBx.Text = "" Then
                 MsgBox("Please enter a value for this field")
-                txtBx.Focus()
+                Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(Sub() txtBx.Focus()))
             Else
                 Exit Sub
             End If
