@@ -162,7 +162,6 @@ Partial Public Class StructureControl
 
             SetFiberOrMesh()
 
-            'Addressing MelneNia Issue
             If ProjectManager.Project.ComdeckStructure.Sheeting.Deck_EqName = "MelneNia 210" _
                 Or ProjectManager.Project.ComdeckStructure.Sheeting.Deck_EqName = "MelneNia 225" Then
                 ' MelneNia 210/225 list continuity options instead of span configurations. Their
@@ -227,7 +226,7 @@ Partial Public Class StructureControl
                 ProjectManager.Project.ComdeckStructure.Sheeting.Deck_EqName = "MelneNia 225" Then
 
                 ' in the database the ConType (Continuous Type) was used for this setting
-                ' V8 - Now need to record both the ConType (Continuous Type) and SpanType values - Address Issue #344
+                ' V8 - Now need to record both the ConType (Continuous Type) and SpanType values
                 structureData.Span.ConType = spanTypeCbx.Value
 
                 ' Eliminate the Concrete Span Type ComboBox
@@ -247,7 +246,7 @@ Partial Public Class StructureControl
                 End If
 
                 ' For all other MelneNia profiles
-                ' V8 - Now need to record both the ConType (Continuous Type) and SpanType values - Address Issue #344
+                ' V8 - Now need to record both the ConType (Continuous Type) and SpanType values
                 structureData.Span.SpanType = spanTypeCbx.Value
                 updateSpanSide2Txt()
 

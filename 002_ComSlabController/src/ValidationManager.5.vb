@@ -431,7 +431,6 @@ Partial Public Module ValidationManager
         Dim MeshCoverBetween15mmAndDraw As String = "Nesting of mesh and use of lacing bars may be required for the construction of the slab. Would you like to proceed?"
         Dim MeshCoverBetween20mmAndSpace As String = "Nesting of mesh may be required for construction of the slab. Would you like to proceed?"
         Dim ex_h As Single = -1
-        'IT is response to service request #1062089
         '60mm and 80mm
         If ProjectManager.Project.ComdeckStructure.Sheeting.Deck_Name = "MelneNia 60" Or ProjectManager.Project.ComdeckStructure.Sheeting.Deck_Name = "MelneNia 80" Then
             ' ex_h lowers the largest allowed cover by 15 mm for these two profiles only.

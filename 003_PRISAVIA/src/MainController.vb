@@ -654,8 +654,8 @@ Public Module MainController
     ''' CS.def are 0, which affects calcLoads stage 2 and ponding.
     ''' </summary>
     Sub outputReset()
-        'BUG 994 - control moments and shears
-        'BUG 1065 - reset variables for multiple runs on analysis
+        'control moments and shears
+        'reset variables for multiple runs on analysis
         ufs.aa = 0
         ufs.bb = 0
         ufs.cc = 0
@@ -805,8 +805,7 @@ Public Module MainController
         Min_mom = 0
         Fire.UF1 = 0
         CS.def1 = 0
-        'Bug 3933 at Ver 1.6.04
-        'Bug 9164 - variables not initialised
+        'variables not initialised
         FibreForceinSteelDeck = 0
         FibreAppliedShear = 0
         FibreShearBondCapacity = 0
