@@ -222,7 +222,7 @@ Partial Public Class MelneniaBS5950ReportGenerator
                 Doc.RenderBlock(table)
                 ' The detailed tables print only for reinforcement type 0 with a fire period no
                 ' longer than fire_prdmax.
-                If m_rd.PRISAVIA.slab_reinfType = 0 And m_rd.PRISAVIA.fire_prd <= m_rd.PRISAVIA.fire_prdmax Then
+                If m_rd.PRISAVIA.slab_reinfType = REINFORCEMENT_TYPE.rtFibre And m_rd.PRISAVIA.fire_prd <= m_rd.PRISAVIA.fire_prdmax Then
                     If m_rd.PRISAVIA.OutputBendingDeflectionTable Then
                         nsPrintTableBMomentDProfiles(Doc)
                     End If

@@ -41,7 +41,7 @@ Partial Public Class MelneniaBS5950ReportGenerator
         cover_type = " Grade " & m_rd.PRISAVIA.slab_class & ";"
         ' slab_reinfType 1 selects mesh. Any other value is printed as fibre here, while chkCover
         ' skips its checks only for 0.
-        If m_rd.PRISAVIA.slab_reinfType = 1 Then
+        If m_rd.PRISAVIA.slab_reinfType = REINFORCEMENT_TYPE.RT_MESH Then
             state = " Mesh : " & strMesh & "]"
         Else
             ' Str puts a leading space before a non-negative number, so the NovoMesh value in the
@@ -92,7 +92,7 @@ Partial Public Class MelneniaBS5950ReportGenerator
             C1_FillTableCell(tbl, curr_row, 1, Format(m_rd.PRISAVIA.bar_yr, "# mm"), Font_Regular, AlignHorzEnum.Near, 1, 1)
         End If
 
-        If m_rd.PRISAVIA.slab_reinfType = 1 Then
+        If m_rd.PRISAVIA.slab_reinfType = REINFORCEMENT_TYPE.RT_MESH Then
             curr_row = curr_row + 1
             C1_FillTableCell(tbl, curr_row, 0, "Mesh reinforcement : ", Font_Bold, AlignHorzEnum.Near, 1, 1)
             curr_row = curr_row + 1
@@ -181,7 +181,7 @@ Partial Public Class MelneniaBS5950ReportGenerator
         txtcvr = ""
         ' Fibre-reinforced slabs return here before any limit or topping value is assigned. Those
         ' ByRef arguments therefore keep whatever the caller passed in.
-        If m_rd.PRISAVIA.slab_reinfType = 0 Then Exit Sub
+        If m_rd.PRISAVIA.slab_reinfType = REINFORCEMENT_TYPE.rtFibre Then Exit Sub
 
         ' The length test reads the stored mesh_type, not the display name built in
         ' PrintConcreteSlabData, so the New Zealand suffix never moves a mesh into the wider

@@ -638,7 +638,7 @@ Public Class MelneniaEurocodesReportGenerator
 
         ' When the reinforcement type is 0, nothing below runs. failcvr and txtcvr stay cleared,
         ' and topping_thk and the mesh limits keep whatever values the caller passed in.
-        If (m_rd.PRISAVIA.slab_reinfType <> 0) Then
+        If (m_rd.PRISAVIA.slab_reinfType <> REINFORCEMENT_TYPE.rtFibre) Then
             ' Mesh names longer than four characters use the larger multipliers of mesh_dia (3, 5,
             ' 8 instead of 2, 3, 4). With mesh_dia 10 that is 30, 50, 80 rather than 20, 30, 40.
             If (Len(m_rd.PRISAVIA.mesh_type) > 4) Then

@@ -40,7 +40,7 @@ Partial Public Class MelneniaNZSASReportGenerator
 
         Dim top As String
         ' Only slab_reinfType 1 is treated as mesh; every other value prints as fibre.
-        If m_rd.PRISAVIA.slab_reinfType = 1 Then
+        If m_rd.PRISAVIA.slab_reinfType = REINFORCEMENT_TYPE.RT_MESH Then
             top = " Mesh : " & value & ")"
         Else
             top = " Fibre Reinforced : FibreMesh " & Format(m_rd.fibre_details.fibreMesh, "0.0") & _
@@ -110,7 +110,7 @@ Partial Public Class MelneniaNZSASReportGenerator
 
         End If
 
-        If m_rd.PRISAVIA.slab_reinfType = 1 Then
+        If m_rd.PRISAVIA.slab_reinfType = REINFORCEMENT_TYPE.RT_MESH Then
             row = row + 1
             Call C1_FillTableCell(tbl, row, 0, "Mesh reinforcement : ", Font_Bold, 0, 1, 1)
             row = row + 1
@@ -206,7 +206,7 @@ Partial Public Class MelneniaNZSASReportGenerator
         failcvr = False
         txtcvr = ""
 
-        If m_rd.PRISAVIA.slab_reinfType = 0 Then Exit Sub
+        If m_rd.PRISAVIA.slab_reinfType = REINFORCEMENT_TYPE.rtFibre Then Exit Sub
         ' Limits are multiples of the mesh bar diameter. Any mesh_layer other than 1 gets the
         ' double-layer factors (3, 5, 8) instead of (2, 3, 4).
         If m_rd.PRISAVIA.mesh_layer = 1 Then
