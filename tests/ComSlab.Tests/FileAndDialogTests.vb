@@ -130,6 +130,22 @@ Public Class FileAndDialogTests
                End Sub)
     End Sub
 
+    ' A code change taken back with Cancel after an accepted one leaves the stored code and its locale.
+    <Fact>
+    Public Sub CancellingASecondCodeChangeKeepsTheCodeAndItsLocale()
+        Ui.WithMainWindow("Eurocode", Sub(main)
+                   Dim locale = ProjectManager.CurrentLocal.Name
+                   Ui.Answering(Sub() Meeting(Of ComSlabApp.JobPropertyForm)(Sub() Ui.Click(main, "property_toolBtn"),
+                                    Sub(f)
+                                        f.standardCb.Text = "AS/NZS 2327"
+                                        f.standardCb.Text = "BS5950"
+                                        f.okBtn.PerformClick()
+                                    End Sub), DialogResult.OK, DialogResult.Cancel)
+                   Assert.Equal("Eurocode", ProjectManager.CurrentDesignCode.Name)
+                   Assert.Equal(locale, ProjectManager.CurrentLocal.Name)
+                              End Sub)
+    End Sub
+
     <Fact>
     Public Sub PreferencesChooseATemplateThatNewOpensAndCheckForUpdates()
         Dim file = TempProject("Template")
