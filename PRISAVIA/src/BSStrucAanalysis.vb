@@ -769,13 +769,8 @@ Public Module BSStrucAanalysis
 
                 csr = bm / 1000 + (1 - x(p_counter) / L) * x(p_counter)
 
-                If p_counter = 1 Or p_counter = no_of_Pts - 1 Then
-                    intg = intg + csb * (spacing_along_x)
-                    intgr = intgr + csr * (spacing_along_x)
-                Else
-                    intg = intg + csb * (spacing_along_x)
-                    intgr = intgr + csr * (spacing_along_x)
-                End If
+                intg = intg + csb * (spacing_along_x)
+                intgr = intgr + csr * (spacing_along_x)
             End If
         Next
         beb = intg / (xe - xs)

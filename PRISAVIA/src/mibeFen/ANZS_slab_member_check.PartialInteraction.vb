@@ -427,7 +427,7 @@ Partial Public Class ANZS_slab_member_check
                 Dim eleLenth As Double = nodtl - nodsl
 
                 ' Each gap is cut into whole elements no shorter than smAL, or into one element when
-                ' a gap with length is shorter than smAL. For example, a gap of
+                ' a gap of some length is shorter than smAL. For example, a gap of
                 ' 1.0 with smAL 0.15 gives Int(6.67) = 6 elements of 0.1667.
                 Dim noEls As Integer = CInt(Int(eleLenth / smAL))
                 If noEls = 0 AndAlso eleLenth > 0 Then noEls = 1
