@@ -83,7 +83,7 @@ Public Module MainController
                 lLoad.ilc = 0.75
             End If
 
-            ' Only these two locales set ild, and elsewhere the previous value is kept.
+            ' Only these two locales set ild; elsewhere the caller's lLoad_ild input stands.
             Select Case curProject.iLocale
                 Case en_locale.L07_Australia
                     lLoad.ild = 5

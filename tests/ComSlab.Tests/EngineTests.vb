@@ -83,4 +83,41 @@ Public Class EngineTests
         Assert.True(longSpan(0) > 1 AndAlso longSpan(6) > 1, String.Join(" ", longSpan))
         Assert.True(longSpan(3) > shortSpan(3))
     End Sub
+    ' A minimum bar (1) is sized from 6 mm on the first analysis as on every later one.
+    <Fact>
+    Public Sub AMinimumBarGivesTheSameResultOnEveryAnalysis()
+        Dim p = NewSlab(2, 3.0)
+        p.bar_dia = 1
+        Assert.True(p.analyse(), p.Error_Message)
+        Dim first = {p.ufs_ff, p.fire_Msag}
+        Assert.True(p.analyse(), p.Error_Message)
+        Assert.Equal(first, {p.ufs_ff, p.fire_Msag})
+    End Sub
+
+    ' Outside Australia and New Zealand the AS/NZS construction stage takes the caller's ild.
+    <Fact>
+    Public Sub AnAsNzsLocaleWithoutItsOwnIldUsesTheOneGiven()
+        Dim p = NewSlab(3, 3.0)
+        p.iLocale = 1
+        p.lLoad_ild = 2
+        Run(p)
+        Assert.Equal(2, p.lLoad_ild)
+    End Sub
+
+    ' BS5950 graphics at another point count, even before an analysis, draw the 51-point curve of
+    ' the slab given.
+    <Fact>
+    Public Sub Bs5950GraphicsAtAnyPointCountDrawTheSlabGiven()
+        Run(NewSlab(1, 3.0))
+        Dim p = NewSlab(1, 5.0)
+        Assert.True(p.addPointLoad(3, 3, 300, 0, 1500, 200), p.Error_Message)
+        Assert.True(p.CalcGraphics(11), p.Error_Message)
+        Dim positions = Enumerable.Range(1, 11).Select(Function(i) p.Position(i)).ToArray()
+        Dim deflections = Enumerable.Range(1, 11).Select(Function(i) p.DefT(i)).ToArray()
+        Run(p)
+        For i = 0 To 10
+            Assert.Equal(p.Position(5 * i + 1), positions(i), 3)
+            Assert.Equal(p.DefT(5 * i + 1), deflections(i), 3)
+        Next
+    End Sub
 End Class

@@ -3956,6 +3956,18 @@ L0:
     ''' </summary>
     <ComVisible(True)> Function analyse() As Boolean Implements IGDAClass.analyse
         Dim temp As Boolean
+        ' These two run on every analyse and may replace the bar diameter and mesh type inputs, so
+        ' they run before the inputs are copied.
+        calculateBarDia()
+        calculateMesh()
+
+        If spanType = 1 Then
+            span2 = 0
+        ElseIf spanType = 2 Then
+        ElseIf spanType = 3 Then
+            span2 = span1
+        End If
+
         ' The inputs are copied first and the error fields cleared after, so the run starts with
         ' no earlier error recorded.
         SetGlobalsFromProps()
@@ -3997,17 +4009,6 @@ L0:
         ' one. With no loads added they give 0.
         NUMALR = index_alr - 1
         NUMALL = index_all - 1
-
-        ' These two run on every analyse and may replace the bar diameter and mesh type inputs.
-        calculateBarDia()
-        calculateMesh()
-
-        If spanType = 1 Then
-            span2 = 0
-        ElseIf spanType = 2 Then
-        ElseIf spanType = 3 Then
-            span2 = span1
-        End If
 
         Dim anaType = "ALL"
         ' The first argument comes back True when the analysis failed, which is why the result is
@@ -4158,6 +4159,30 @@ L0:
                 ' With 51 points the NS arrays are used as they are, point for point, from slot 1.
                 ' Any other count resamples them by interpolation below.
                 If nPts = 51 Then
+                    On Error GoTo L0
+                    CalcGraphicsCalledFlag = False
+                    Call ClearErrorProps()
+                    If Not NumberOfPoints > 0 Then
+                        lError_Code = -2147219498
+                        lError_Message = "NumberOfPoints value should be greater than 0."
+                        lError_Source = "Method: CalcGraphics"
+                        Return False
+                    End If
+                    ' A new analysis is needed when the point count differs from the last one
+                    ' used, or when analyse has not succeeded since the last failure.
+                    If Not nPoints_Initial = NumberOfPoints Then
+                        recalculateNeeded = True
+                    ElseIf Not AnalyseCalled_Initial Then
+                        recalculateNeeded = True
+                    End If
+                    If recalculateNeeded Then
+                        ' nPoints is set to the requested count before analyse, so the run
+                        ' produces results at this resolution.
+                        InitFlag = True
+                        nPoints = NumberOfPoints
+                        analyseStatus = analyse()
+                        If Not analyseStatus Then Return False
+                    End If
                     ReDim tMa(nPts)
                     ReDim tVa(nPts)
                     ReDim Positiona(nPts)
@@ -4203,6 +4228,7 @@ L0:
                             DefTa(i) = ED11 / (EI) * (NS.defpr + NS.def + NS.defA)
                         Next i
                     End If
+                Else
                     On Error GoTo L0
                     CalcGraphicsCalledFlag = False
                     Call ClearErrorProps()
@@ -4212,22 +4238,17 @@ L0:
                         lError_Source = "Method: CalcGraphics"
                         Return False
                     End If
-                    ' A new analysis is needed when the point count differs from the last one
-                    ' used, or when analyse has not succeeded since the last failure.
                     If Not nPoints_Initial = NumberOfPoints Then
                         recalculateNeeded = True
                     ElseIf Not AnalyseCalled_Initial Then
                         recalculateNeeded = True
                     End If
                     If recalculateNeeded Then
-                        ' nPoints is set to the requested count before analyse, so the run
-                        ' produces results at this resolution.
                         InitFlag = True
                         nPoints = NumberOfPoints
                         analyseStatus = analyse()
                         If Not analyseStatus Then Return False
                     End If
-                Else
                     'calculate positions
                     Dim tt As New lorvaraEurocodeSupportCalcs.lorvara_cls_utils
                     ReDim tMa(nPts)
@@ -4255,7 +4276,7 @@ L0:
                     Dim EI As Single
                     EI = 0.013020833333333334 * t * (t * 1000) ^ 3
                     For i = 1 To nPts
-                        da = xitemp(i)
+                        da = xitemp(i - 1)
                         Dim ttd As Single
                         ttd = -0.041666666666666664 * (2 * t * (da) ^ 3 - (da) ^ 4 - ((t) ^ 3) * da) * (10 ^ 9)
                         D1(i) = ttd / EI * NS.defpr
@@ -4265,12 +4286,11 @@ L0:
                     tVa(0) = 0
                     For i = 1 To nPts
                         Positiona(i) = (((t) / (nPts - 1)) * (i - 1))
-                        Dim ttt As Double
+                        Dim ttt As Double, tttA As Double = 0
+                        ' The two deflection parts are summed as in the 51-point path.
                         tt.SimpleInterpolation(xitemp(i - 1), NS.xi, NS.defii, ttt)
-                        ttt *= 2
-                        tt.SimpleInterpolation(xitemp(i - 1), NS.xi, NS.defAi, ttt)
-                        ttt *= 2
-                        ttt += D1(i)
+                        tt.SimpleInterpolation(xitemp(i - 1), NS.xi, NS.defAi, tttA)
+                        ttt += tttA + D1(i)
                         DefTa(i) = ttt
                         ttt = 0
                         tt.SimpleInterpolation(xitemp(i - 1), NS.xi, NS.Mi, ttt)
@@ -4288,26 +4308,6 @@ L0:
                             ED11 = -0.041666666666666664 * (2 * t * (ED1) ^ 3 - (ED1) ^ 4 - ((t) ^ 3) * (ED1)) * (10 ^ 9)
                             DefTa(i) = ED11 / (EI) * (NS.defpr + NS.def + NS.defA)
                         Next i
-                    End If
-                    On Error GoTo L0
-                    CalcGraphicsCalledFlag = False
-                    Call ClearErrorProps()
-                    If Not NumberOfPoints > 0 Then
-                        lError_Code = -2147219498
-                        lError_Message = "NumberOfPoints value should be greater than 0."
-                        lError_Source = "Method: CalcGraphics"
-                        Return False
-                    End If
-                    If Not nPoints_Initial = NumberOfPoints Then
-                        recalculateNeeded = True
-                    ElseIf Not AnalyseCalled_Initial Then
-                        recalculateNeeded = True
-                    End If
-                    If recalculateNeeded Then
-                        InitFlag = True
-                        nPoints = NumberOfPoints
-                        analyseStatus = analyse()
-                        If Not analyseStatus Then Return False
                     End If
                 End If
 
@@ -4696,6 +4696,7 @@ L0:
         lLoad.ilp = llLoad_ilp 'global
         lLoad.scs = llLoad_scs 'global
         lLoad.sfi = llLoad_sfi 'global
+        lLoad.ild = llLoad_ild
         lLoad.NFL = llLoad_NFL
         lLoad.cdL = llLoad_cdL
         lLoad.idL = llLoad_idL
