@@ -1855,8 +1855,8 @@ Public Class MelneniaEurocodesReportGenerator
             OutputBase.C1_FillTableCell(ctable, 3, 1, Format(m_rd.PRISAVIA.punch_ShearA_control, "#0.00 mm²"), OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
 
             OutputBase.C1_FillTableCell(ctable, 4, 0, "Punching shear resistance ", OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
-            ' The resistance shown is the larger of the two calculated stresses.
-            OutputBase.C1_FillTableCell(ctable, 4, 1, Format(Math.Max(m_rd.PRISAVIA.punch_nu_Rdmax, m_rd.PRISAVIA.punch_nu_Rdc), "#0.00 N/mm²"), OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
+            ' The resistance shown is the smaller of the two calculated stresses, which governs.
+            OutputBase.C1_FillTableCell(ctable, 4, 1, Format(Math.Min(m_rd.PRISAVIA.punch_nu_Rdmax, m_rd.PRISAVIA.punch_nu_Rdc), "#0.00 N/mm²"), OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
 
             OutputBase.C1_FillTableCell(ctable, 5, 0, "Punching load ", OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)
             OutputBase.C1_FillTableCell(ctable, 5, 1, Format(m_rd.PRISAVIA.punch_punchVMax, "#0.00 kN"), OutputBase.Font_Regular, AlignHorzEnum.Near, 1, 1)

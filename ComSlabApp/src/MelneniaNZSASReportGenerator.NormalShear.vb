@@ -236,8 +236,8 @@ Partial Public Class MelneniaNZSASReportGenerator
                 C1_FillTableCell(tb1, nuInt, 1, Format(Auar, "#0.00 mm²"), Font_Regular, C1.C1PrintDocument.AlignHorzEnum.Left, 1, 1)
                 nuInt = nuInt + 1
                 C1_FillTableCell(tb1, nuInt, 0, "Punching shear resistance ", Font_Regular, C1.C1PrintDocument.AlignHorzEnum.Left, 1, 1)
-                ' Only the larger of the two punching resistances is printed.
-                C1_FillTableCell(tb1, nuInt, 1, Format(Math.Max(m_rd.PRISAVIA.punch_nu_Rdmax, m_rd.PRISAVIA.punch_nu_Rdc), "#0.00 N/mm²"), Font_Regular, C1.C1PrintDocument.AlignHorzEnum.Left, 1, 1)
+                ' The smaller of the two punching resistances governs and is printed.
+                C1_FillTableCell(tb1, nuInt, 1, Format(Math.Min(m_rd.PRISAVIA.punch_nu_Rdmax, m_rd.PRISAVIA.punch_nu_Rdc), "#0.00 N/mm²"), Font_Regular, C1.C1PrintDocument.AlignHorzEnum.Left, 1, 1)
                 nuInt = nuInt + 1
             End If
             C1_FillTableCell(tb1, nuInt, 0, "Punching load ", Font_Regular, C1.C1PrintDocument.AlignHorzEnum.Left, 1, 1)

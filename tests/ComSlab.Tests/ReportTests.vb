@@ -56,6 +56,24 @@ Public Class ReportTests
                               End Sub)
     End Sub
 
+    ' Of the two punching shear resistances under a concentrated load, the smaller governs and is printed.
+    <Theory>
+    <InlineData("Eurocode")>
+    <InlineData("AS/NZS 2327")>
+    Public Sub TheFullReportPrintsTheGoverningPunchingResistance(code As String)
+        Ui.WithMainWindow(code, Sub(main)
+                   main.m_LoadingControl.numberOfpointLoadTxt.Text = "1"
+                   Dim load = ProjectManager.Project.Loading.PointLoads.Single()
+                   load.Point_live = 8
+                   load.Point_location = 1500
+                   Ui.Answering(Sub() Ui.Click(main, "Analyse"))
+                   Dim engine = PRISAVIAManager.PrisaviaProject
+                   Dim smaller = Format(Math.Min(engine.punch_nu_Rdmax, engine.punch_nu_Rdc), "#0.00 N/mm²")
+                   Assert.NotEqual(Format(Math.Max(engine.punch_nu_Rdmax, engine.punch_nu_Rdc), "#0.00 N/mm²"), smaller)
+                   Assert.Contains("Punching shear resistance " & vbTab & smaller, Preview(main, "FullPreview"))
+                              End Sub)
+    End Sub
+
     <Fact>
     Public Sub AReportAfterAChangedInputShowsTheNewAnalysis()
         Ui.WithMainWindow("Eurocode", Sub(main)
