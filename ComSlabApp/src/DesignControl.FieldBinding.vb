@@ -256,6 +256,8 @@ Partial Public Class DesignControl
             End If
         ElseIf sender Is fireResistanceCb Then
             ' The period list values are strings, so the selection is parsed back to a number.
+            ' Fire_Prd stays unchanged when a reloaded list holds no period to select.
+            If fireResistanceCb.Value Is Nothing Then Exit Sub
             design.FireDes.Fire_Prd = Double.Parse(fireResistanceCb.Value)
         ElseIf sender Is shearDesignMethodCb Then
             design.FireDes.LongShear_Meth = shearDesignMethodCb.Value
